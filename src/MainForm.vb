@@ -1,0 +1,199 @@
+Public Class MainForm
+
+    Private mapper As DirectoryMapper
+    Private fetcher As RecordFetcher
+    Private dataSource As DataSourceService
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        Dim ico = Me.GetType().Assembly.GetManifestResourceStream("Active_Directory_2._0.Form1.ico")
+        Me.Icon = New Icon(ico)
+    End Sub
+
+    Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
+        dataSource = New DataSourceService
+        mapper = New DirectoryMapper
+        Try
+
+            Dim fieldNames, fieldValues, fieldName As String
+            Dim selectedCount As Integer
+            fieldNames = ""
+            fieldValues = ""
+            fieldName = ""
+            selectedCount = 0
+            Dim selectedValue As String
+            AppState.Label = ""
+            For Each Getctr As Control In CriteriaGroup.Controls
+                If Getctr.GetType.Name.ToLower = "cmb".ToLower Then
+                    Dim combo As ComboBox = CType(Getctr, ComboBox)
+                    ' Index 0 counts as no choice, because the loader preselects the first item in
+                    ' every combo.
+                    If combo.SelectedIndex > 0 Then
+                        selectedCount = selectedCount + 1
+                        fieldName = combo.Name
+                        fieldNames = fieldNames & combo.Name & ","
+                        fieldValues = String.Concat(fieldValues, combo.SelectedItem, ",")
+                        ' Each pick appends "[", the item and "].[". For example, picks A then B
+                        ' give "[A].[[B].[".
+                        AppState.Label = String.Concat(AppState.Label, "[", combo.SelectedItem, "].[")
+                        selectedValue = combo.SelectedItem.ToString
+                        mapper.ᤊ(fieldName, selectedValue)
+                    End If
+                End If
+            Next
+            AppState.RowCount = selectedCount
+            ' Header and Footer are stored before the trailing commas are trimmed, so they keep
+            ' them. For example, picks in displayName and title give a Header of
+            ' "displayName,title,".
+            AppState.Header = fieldNames
+            AppState.Footer = fieldValues
+            fieldNames = fieldNames.TrimEnd(","c)
+            fieldValues = fieldValues.TrimEnd(","c)
+            ' Pushes this form onto the shared stack so the next screen's cancel can pop back to
+            ' it. The cancel handler below always reopens the last pushed form.
+            AppState.CachedItems.Add(Me)
+            Dim criteriaForm As SearchCriteriaForm = New SearchCriteriaForm
+            criteriaForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
+            criteriaForm.Show(Me)
+            ' The form is hidden rather than closed, because closing it ends the application.
+            Me.Visible = False
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            ' Failures are only logged, and the form stays open. The cursor is reset after the Try
+            ' block, so it is restored in both cases.
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+    End Sub
+
+#Region "ផ្នែកផ្ទុក ពត៌មាននៅក្នុង comM "
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        AppState.PendingItems.Add(Me)
+        dataSource = New DataSourceService
+
+        Dim userName As String = dataSource.DbUserName
+        Dim password As String = dataSource.DbPassword
+        ' A missing password becomes "" so the ToLower call in the name check cannot throw on
+        ' Nothing.
+        If password Is Nothing Then
+            password = ""
+        End If
+        Dim values As System.Collections.ArrayList
+        Dim ctl As System.Windows.Forms.Control
+        Dim combo As System.Windows.Forms.ComboBox
+        Dim item As String
+        Dim searchBase3 As String
+        Dim results3 As System.Collections.ArrayList
+        Dim searchBase2 As String
+        Dim results2 As System.Collections.ArrayList
+        Dim searchBase1 As String
+        Dim results1 As System.Collections.ArrayList
+        Try
+            ' DatabaseIndex picks the source. With 0 the values come from a query string, and with
+            ' 1 to 3 they come from SearchBase.
+            If DataSourceService.DatabaseIndex = 0 Then
+                dataSource = New DataSourceService
+                Dim query As String
+                query = ""
+                query = "" & dataSource.ProviderName & ""
+                query = "ou=" & dataSource.SearchBase & "]"
+                fetcher = New RecordFetcher
+                values = fetcher.FetchValues(query, DataSourceService.DatabaseIndex)
+                For Each ctl In CriteriaGroup.Controls
+                    If ctl.GetType.Name.ToString.ToLower = "cmb" Then
+                        fetcher = New RecordFetcher
+                        combo = CType(ctl, ComboBox)
+                        For Each item In values
+                            combo.Items.Add(item)
+                        Next
+                        ' Setting SelectedIndex on an empty list would throw, so the first item is
+                        ' selected only when items exist.
+                        If combo.Items.Count > 0 Then
+                            combo.SelectedIndex = 0
+                        End If
+                        ' Combos named "cbo" plus the database user, password or DSN name are
+                        ' disabled so those columns cannot be mapped.
+                        If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & password.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
+                            ctl.Enabled = False
+                        End If
+                    End If
+                Next
+            End If
+            If DataSourceService.DatabaseIndex = 3 Then
+                dataSource = New DataSourceService
+                searchBase3 = dataSource.SearchBase
+                fetcher = New RecordFetcher
+                results3 = fetcher.FetchValues(searchBase3, DataSourceService.DatabaseIndex)
+                FillCombos(results3)
+            End If
+            If DataSourceService.DatabaseIndex = 2 Then
+                dataSource = New DataSourceService
+                searchBase2 = dataSource.SearchBase
+                fetcher = New RecordFetcher
+                results2 = fetcher.FetchValues(searchBase2, DataSourceService.DatabaseIndex)
+                FillCombos(results2)
+            End If
+            If DataSourceService.DatabaseIndex = 1 Then
+                dataSource = New DataSourceService
+                searchBase1 = dataSource.SearchBase
+                fetcher = New RecordFetcher
+                results1 = fetcher.FetchValues(searchBase1, DataSourceService.DatabaseIndex)
+                FillCombos(results1)
+            End If
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+    End Sub
+#End Region
+#Region "ផ្នែក exit form"
+    Private Sub CancelFormButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' Requires CachedItems to hold at least one form. If it is empty, lastIndex is -1 and the
+        ' lookup throws.
+        Dim lastIndex As Integer = AppState.CachedItems.Count - 1
+        Dim previousForm As Form = CType(AppState.CachedItems(lastIndex), Form)
+        previousForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
+        previousForm.Show()
+        AppState.CachedItems.RemoveAt(lastIndex)
+        Me.Visible = False
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Ends the whole application.
+    ''' </summary>
+    Private Sub ClearButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        System.Windows.Forms.Application.Exit()
+    End Sub
+
+#Region "ផ្នែកcallផុងCom"
+    Private Sub FillCombos(ByVal items As System.Collections.ArrayList)
+        Dim ctl As System.Windows.Forms.Control
+        Dim combo As System.Windows.Forms.ComboBox
+        For Each ctl In CriteriaGroup.Controls
+            If ctl.GetType.Name.ToString.ToLower = "cmd" Then
+                combo = CType(ctl, ComboBox)
+                For Each item As String In items
+                    combo.Items.Add(item)
+                Next
+                If combo.Items.Count > 0 Then
+                    combo.SelectedIndex = 0
+                End If
+                If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DbPassword.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
+                    ctl.Enabled = False
+                End If
+            End If
+        Next
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' Closing this window ends the application, including any hidden forms.
+    ''' </summary>
+    Private Sub MainForm_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        System.Windows.Forms.Application.Exit()
+    End Sub
+
+End Class

@@ -1,0 +1,175 @@
+Public Class RecordListForm
+    Private PCls As DsnConfigurator
+    ''' <summary>
+    ''' Stays True unless OK or Cancel hands off to another window, so any other close, such as the
+    ''' title-bar X, ends the whole application in Exchange_Closed.
+    ''' </summary>
+    Private chk As Boolean = True
+    Dim objMEX As New DetailForm
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub Exchange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            ReloadRecords()
+            ' Column widths are set only when rows exist. This needs at least three columns in the
+            ' table.
+            If dgExchange.RowCount > 0 Then
+                dgExchange.Columns.Item(0).Width = 100
+                dgExchange.Columns.Item(1).Width = 100
+                dgExchange.Columns.Item(2).Width = 200
+            End If
+            AppState.PendingItems.Add(Me)
+        Catch ex As Exception
+            Dim _Log As New ErrorLogger
+            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+
+    End Sub
+
+    Private Sub BtnAddExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddExchange.Click
+        PCls = New DsnConfigurator()
+        ' Only DatabaseIndex values 1, 2 and 3 call the configurator. Any other value changes
+        ' nothing, and the list is still reloaded.
+        If DataSourceService.DatabaseIndex = 3 Then
+            PCls.AddUserDsn("", "", Me)
+        End If
+        If DataSourceService.DatabaseIndex = 2 Then
+            PCls.AddDsnFromHandle("", "", Me.Handle.ToInt32)
+        End If
+        If DataSourceService.DatabaseIndex = 1 Then
+            PCls.AddSystemDsn("", "", Me)
+        End If
+        ReloadRecords()
+    End Sub
+
+    Private Sub BtnDeleteExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDeleteExchange.Click
+        Try
+            If dgExchange.RowCount = 0 Then
+                MessageBox.Show(StringTable.NoRowSelectedDelete, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                BtnAddExchange.Focus()
+            ElseIf dgExchange.RowCount > 0 Then
+                ' A row whose first cell is blank is skipped without a message.
+                If dgExchange.CurrentRow.Cells(0).Value.ToString = "" Then
+                Else
+                    If MessageBox.Show(StringTable.DeleteQuestion, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                        Dim x1 As String = dgExchange.CurrentRow.Cells(0).Value.ToString
+                        PCls = New DsnConfigurator()
+                        If DataSourceService.DatabaseIndex = 3 Then
+                            PCls.RemoveUserDsn(x1, "", Me)
+                        End If
+                        If DataSourceService.DatabaseIndex = 2 Then
+                            PCls.RemoveSystemDsn(x1, "", Me)
+                        End If
+                        If DataSourceService.DatabaseIndex = 1 Then
+                            PCls.RemoveDsnDetached(x1, "", Me)
+                        End If
+                        ReloadRecords()
+                    End If
+                End If
+            End If
+        Catch ex As Exception
+            Dim _Log As New ErrorLogger
+            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Binds the freshly read table, then clears the shared OdbcRegistry fields so the next call
+    ''' builds a new table. The grid keeps its own reference, so clearing DataSourceTable does not
+    ''' empty the list.
+    ''' </summary>
+    Public Sub ReloadRecords()
+        OdbcRegistry.GetUserDataSources()
+        dgExchange.DataSource = OdbcRegistry.DataSourceTable
+        dgExchange.Focus()
+        OdbcRegistry.DataSourceTable = Nothing
+        OdbcRegistry.DataSourceNames = Nothing
+        OdbcRegistry.TableInitialized = False
+    End Sub
+
+    Private Sub BtnUpDateExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpDateExchange.Click
+        If dgExchange.RowCount = 0 Then
+            MessageBox.Show(StringTable.NoRowSelectedEdit, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            BtnAddExchange.Focus()
+        ElseIf dgExchange.RowCount > 0 Then
+            Dim x1 As String = dgExchange.CurrentRow.Cells(0).Value.ToString
+            Dim x2 As String = dgExchange.CurrentRow.Cells(1).Value.ToString
+            PCls = New DsnConfigurator()
+            If DataSourceService.DatabaseIndex = 3 Then
+                PCls.ConfigureUserDsn(x1, x2, Me)
+            End If
+            If DataSourceService.DatabaseIndex = 2 Then
+                PCls.ConfigureDsnLegacy(x1, x2, Me)
+            End If
+            If DataSourceService.DatabaseIndex = 1 Then
+                PCls.ConfigureSystemDsn(x1, x2, Me)
+            End If
+            ReloadRecords()
+        End If
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        Try
+            If dgExchange.RowCount = 0 Then
+                MessageBox.Show(StringTable.NoRowSelected, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                BtnAddExchange.Focus()
+            ElseIf dgExchange.RowCount > 0 Then
+                ' The second cell must be filled before the entry can be handed on. Otherwise the
+                ' user is sent to Edit.
+                If dgExchange.CurrentRow.Cells(1).Value.ToString = "" Then
+                    MessageBox.Show(StringTable.NoInfrSelected, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    BtnUpDateExchange.Focus()
+                Else
+                    ' PendingName and PendingValue are set before the detail window is shown, so
+                    ' it can read the chosen entry.
+                    OdbcRegistry.PendingName = dgExchange.CurrentRow.Cells(0).Value.ToString
+                    OdbcRegistry.PendingValue = dgExchange.CurrentRow.Cells(1).Value.ToString()
+
+                    ' Registers this form in CachedItems, where Cancel looks up its previous
+                    ' window.
+                    AppState.CachedItems.Add(Me)
+                    objMEX.Location = New Point(Location.X, Location.Y)
+                    objMEX.Visible = True
+                    chk = False
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+            Dim _Log As New ErrorLogger
+            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        ' Cancel needs at least one entry in CachedItems. It goes back to the first one, placed
+        ' where this form is, and only hides this form.
+        Dim ObjForm As Form = CType(AppState.CachedItems.Item(0), Form)
+        ObjForm.Location = New Point(Location.X, Location.Y)
+        ObjForm.Visible = True
+        chk = False
+        Me.Visible = False
+    End Sub
+
+    Private Sub dgvInfrastructure_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        If dgExchange.RowCount > 0 Then
+            If dgExchange.CurrentRow.Cells(1).Value.ToString <> "" Then
+                If e.KeyCode = Keys.Return Then
+                    btnOK_Click(sender, e)
+                End If
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Closing that did not come from OK or Cancel exits the application.
+    ''' </summary>
+    Private Sub Exchange_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If chk = True Then
+            Application.Exit()
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,181 @@
+Partial Public Class SearchCriteriaForm
+    Private dataService As DataSourceService
+    Private directoryMapper As DirectoryMapper
+    Private recordFetcher As RecordFetcher
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub SearchCriteriaForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Registers this form in the pending list before anything can fail, so it is recorded even
+        ' if loading the filter values throws.
+        AppState.PendingItems.Add(Me)
+
+        dataService = New DataSourceService
+        Dim userName As String = dataService.DbUserName
+        Dim password As String = dataService.DbPassword
+        ' A null password becomes empty so the ToLower comparison on the control names below
+        ' cannot throw.
+        If password Is Nothing Then password = ""
+
+        Try
+            If DataSourceService.DatabaseIndex = 0 Then
+                dataService = New DataSourceService
+                Dim cb_Value As String = ""
+                cb_Value = StringTable.ProviderQueryStart + dataService.ProviderName + StringTable.ProviderQueryEnd
+                cb_Value = StringTable.SearchBaseQueryStart + dataService.SearchBase + "]"
+
+                recordFetcher = New RecordFetcher
+                Dim values As ArrayList = recordFetcher.FetchValues(cb_Value, DataSourceService.DatabaseIndex)
+
+                Dim ctrl As Control
+
+                For Each ctrl In optionsGroup.Controls
+                    ' Only combo boxes are filled. Labels in the same group are skipped by
+                    ' comparing the lower-cased type name.
+                    If ctrl.GetType().Name.ToString().ToLower() = StringTable.ComboBoxTypeName Then
+                        recordFetcher = New RecordFetcher
+                        Dim combo As ComboBox = CType(ctrl, ComboBox)
+                        For Each value As String In values
+                            combo.Items.Add(value)
+                        Next
+                        ' The first entry is preselected, and btnOk_Click treats index 0 as "no
+                        ' filter". An empty list leaves SelectedIndex at -1, which is also ignored
+                        ' there.
+                        If combo.Items.Count > 0 Then
+                            combo.SelectedIndex = 0
+                        End If
+                        ' A combo whose name matches one of these prefixes plus a connection value
+                        ' is disabled, so the user cannot change a filter tied to the current
+                        ' connection.
+                        If ctrl.Name.ToLower() = StringTable.AdNameControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.ServerControlPrefix + password.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnControlPrefix + dataService.DsnName.ToLower() Then
+                            ctrl.Enabled = False
+                        End If
+
+                    End If
+                Next
+            End If
+            If DataSourceService.DatabaseIndex = 3 Then
+                dataService = New DataSourceService
+                Dim cmdString As String = dataService.SearchBase
+                recordFetcher = New RecordFetcher
+                Dim empre As ArrayList = recordFetcher.FetchValues(cmdString, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(empre)
+
+            End If
+            If DataSourceService.DatabaseIndex = 2 Then
+                dataService = New DataSourceService
+                Dim dept As String = dataService.SearchBase
+                recordFetcher = New RecordFetcher
+                Dim empre As ArrayList = recordFetcher.FetchValues(dept, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(empre)
+            End If
+            If DataSourceService.DatabaseIndex = 1 Then
+                dataService = New DataSourceService
+                Dim commondn As String = dataService.SearchBase
+                recordFetcher = New RecordFetcher
+                Dim empre As ArrayList = recordFetcher.FetchValues(commondn, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(empre)
+            End If
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills every combo in the group with the same list and disables those tied to the current
+    ''' connection.
+    ''' </summary>
+    Private Sub FillFilterCombos(ByVal items As ArrayList)
+        Dim ctrl As Control
+        For Each ctrl In optionsGroup.Controls
+            If ctrl.GetType().Name.ToString().ToLower() = StringTable.ComboTypeName Then
+                Dim t As ComboBox = CType(ctrl, ComboBox)
+                For Each m As String In items
+                    t.Items.Add(m)
+                Next
+                If t.Items.Count > 0 Then
+                    t.SelectedIndex = 0
+                End If
+                If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + dataService.DbPassword.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.DsnName.ToLower() Then
+                    ctrl.Enabled = False
+                End If
+            End If
+        Next
+    End Sub
+
+    Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Cursor.Current = Cursors.WaitCursor
+
+        dataService = New DataSourceService
+        directoryMapper = New DirectoryMapper
+        Try
+            Dim mfilter As String = ""
+            Dim Fvalue As String = ""
+            Dim fcombo As String = ""
+            Dim filterCount As Integer = 0
+            For Each ctrl As Control In optionsGroup.Controls
+                If ctrl.GetType().Name.ToLower() = StringTable.ComboControlType.ToLower() Then
+                    ' Index 0 is the default entry and is not counted as a chosen filter.
+                    If CType(ctrl, ComboBox).SelectedIndex > 0 Then
+                        filterCount += 1
+                        fcombo = CType(ctrl, ComboBox).Name
+                        ' Names and values are built in the same control order, so the nth name
+                        ' pairs with the nth value, e.g. "a,b," with "x,y,".
+                        mfilter += CType(ctrl, ComboBox).Name + ","
+                        Fvalue &= CStr(CType(ctrl, ComboBox).SelectedItem) & ","
+                        AppState.Label &= "[" & CStr(CType(ctrl, ComboBox).SelectedItem) & StringTable.FilterValueClose
+
+                        Dim mrtnStr As String = CType(ctrl, ComboBox).SelectedItem.ToString()
+                        directoryMapper.ApplyFilter(fcombo, mrtnStr)
+                    End If
+                End If
+            Next
+            AppState.RowCount += filterCount
+            ' These keep the trailing comma because they are stored before the trim below.
+            AppState.Suffix = mfilter
+            AppState.Prefix = Fvalue
+
+            mfilter = mfilter.TrimEnd(","c)
+            Fvalue = Fvalue.TrimEnd(","c)
+
+            Dim mainForm As New MainForm2
+            ' Pushed so a later window can come back here. btnCancel_Click pops the last entry.
+            AppState.CachedItems.Add(Me)
+
+            mainForm.Location = New Point(Me.Location.X, Me.Location.Y)
+            mainForm.Show(Me)
+            ' Hidden rather than closed, because closing this form exits the application.
+            Me.Visible = False
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+        End Try
+        Cursor.Current = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' Requires at least one cached form, since it shows and removes the last entry.
+    ''' </summary>
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim lastIndex As Integer = AppState.CachedItems.Count - 1
+        Dim previousForm As Form = CType(AppState.CachedItems.Item(lastIndex), Form)
+        previousForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
+        previousForm.Show()
+        AppState.CachedItems.RemoveAt(lastIndex)
+        Me.Visible = False
+    End Sub
+
+    Private Sub btnExit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Application.Exit()
+    End Sub
+
+    Private Sub SearchCriteriaForm_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+        Application.Exit()
+
+    End Sub
+
+
+End Class
