@@ -39,7 +39,7 @@ Public Class DirectoryForm
     ''' enabled before the first window is created.
     ''' </summary>
     <System.STAThread()>
-    Private Shared Sub StartApplication()
+    Public Shared Sub Main()
         System.Windows.Forms.Application.EnableVisualStyles()
         System.Windows.Forms.Application.Run(New DirectoryForm())
     End Sub

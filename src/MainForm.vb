@@ -26,7 +26,7 @@ Public Class MainForm
             Dim selectedValue As String
             AppState.Label = ""
             For Each Getctr As Control In CriteriaGroup.Controls
-                If Getctr.GetType.Name.ToLower = "cmb".ToLower Then
+                If Getctr.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
                     Dim combo As ComboBox = CType(Getctr, ComboBox)
                     ' Index 0 counts as no choice, because the loader preselects the first item in
                     ' every combo.
@@ -39,7 +39,7 @@ Public Class MainForm
                         ' give "[A].[[B].[".
                         AppState.Label = String.Concat(AppState.Label, "[", combo.SelectedItem, "].[")
                         selectedValue = combo.SelectedItem.ToString
-                        mapper.ᤊ(fieldName, selectedValue)
+                        mapper.SetCmbSelecteItem(fieldName, selectedValue)
                     End If
                 End If
             Next
@@ -98,11 +98,11 @@ Public Class MainForm
                 Dim query As String
                 query = ""
                 query = "" & dataSource.ProviderName & ""
-                query = "ou=" & dataSource.SearchBase & "]"
+                query = StringTable.SearchBaseQueryStart & dataSource.SearchBase & "]"
                 fetcher = New RecordFetcher
                 values = fetcher.FetchValues(query, DataSourceService.DatabaseIndex)
                 For Each ctl In CriteriaGroup.Controls
-                    If ctl.GetType.Name.ToString.ToLower = "cmb" Then
+                    If ctl.GetType.Name.ToString.ToLower = StringTable.ComboBoxTypeName Then
                         fetcher = New RecordFetcher
                         combo = CType(ctl, ComboBox)
                         For Each item In values
@@ -173,7 +173,7 @@ Public Class MainForm
         Dim ctl As System.Windows.Forms.Control
         Dim combo As System.Windows.Forms.ComboBox
         For Each ctl In CriteriaGroup.Controls
-            If ctl.GetType.Name.ToString.ToLower = "cmd" Then
+            If ctl.GetType.Name.ToString.ToLower = StringTable.ComboBoxTypeName Then
                 combo = CType(ctl, ComboBox)
                 For Each item As String In items
                     combo.Items.Add(item)

@@ -284,7 +284,7 @@ Public Class MainForm2
                         AppState.Label &= "[" & (CType(c, ComboBox)).SelectedItem & StringTable.RS
 
                         Dim cc As String = (CType(c, ComboBox)).SelectedItem.ToString()
-                        mm.InsertIntoAttributesTable(CriteriaFieldName, cc)
+                        mm.SetCmbSelecteItem(CriteriaFieldName, cc)
 
                         ' Only whether this is zero is checked below. Three picks add 1+2+3 = 6.
                         AppState.RowCount += tot

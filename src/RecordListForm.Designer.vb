@@ -20,7 +20,7 @@ Partial Class RecordListForm
     Private Label4 As System.Windows.Forms.Label
     Private Label5 As System.Windows.Forms.Label
     Private groupBox1 As System.Windows.Forms.GroupBox
-    Private dgExchange As System.Windows.Forms.DataGridView
+    Private WithEvents dgExchange As System.Windows.Forms.DataGridView
 
     'Windows Form Designer requires the following procedure
     'It can be modified using the Windows Form Designer.  
@@ -111,7 +111,7 @@ Partial Class RecordListForm
         Me.Label5.BackColor = System.Drawing.Color.White
         Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label5.ForeColor = System.Drawing.Color.Black
-        Me.Label5.Image = Global.Active_Directory_2._0.Properties.My.Resources.Resources.AboutLogo2
+        Me.Label5.Image = Global.Active_Directory_2._0.Properties.Resources.AboutLogo2
         Me.Label5.ImageAlign = System.Drawing.ContentAlignment.TopRight
         Me.Label5.Location = New System.Drawing.Point(2, 2)
         Me.Label5.Name = "Label5"

@@ -153,7 +153,7 @@ Public Class RecordListForm
         Me.Visible = False
     End Sub
 
-    Private Sub dgvInfrastructure_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub dgvInfrastructure_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgExchange.KeyDown
         If dgExchange.RowCount > 0 Then
             If dgExchange.CurrentRow.Cells(1).Value.ToString <> "" Then
                 If e.KeyCode = Keys.Return Then

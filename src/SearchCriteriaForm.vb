@@ -129,7 +129,7 @@ Partial Public Class SearchCriteriaForm
                         AppState.Label &= "[" & CStr(CType(ctrl, ComboBox).SelectedItem) & StringTable.FilterValueClose
 
                         Dim mrtnStr As String = CType(ctrl, ComboBox).SelectedItem.ToString()
-                        directoryMapper.ApplyFilter(fcombo, mrtnStr)
+                        directoryMapper.SetCmbSelecteItem(fcombo, mrtnStr)
                     End If
                 End If
             Next

@@ -1,0 +1,77 @@
+Imports System.Reflection
+
+<Assembly: Apartment(System.Threading.ApartmentState.STA)>
+
+''' <summary>
+''' Drives the program's forms as a user would, without waiting on a dialog: private controls and
+''' handlers are reached by name, and message boxes are answered and their texts kept.
+''' </summary>
+Public Module Ui
+    Private Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+
+    ''' <summary>A private field of the form (a control or a value).</summary>
+    Public Function Field(Of T)(ByVal target As Object, ByVal name As String) As T
+        Return CType(target.GetType().GetField(name, Members).GetValue(target), T)
+    End Function
+
+    Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        target.GetType().GetField(name, Members).SetValue(target, value)
+    End Sub
+
+    ''' <summary>Calls a private event handler as the control would.</summary>
+    Public Sub Raise(ByVal target As Object, ByVal handler As String, Optional ByVal args As EventArgs = Nothing)
+        target.GetType().GetMethod(handler, Members).Invoke(target, New Object() {target, If(args, EventArgs.Empty)})
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action; each form of type T that opens meanwhile (a modal one too) is handed to
+    ''' the handler once, and each message box is answered with the given result. Returns the
+    ''' message boxes' texts in order.
+    ''' </summary>
+    Public Function Run(ByVal action As Action, Optional ByVal answer As DialogResult = DialogResult.OK, Optional ByVal handler As Action(Of Form) = Nothing, Optional ByVal formType As Type = Nothing) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim handled As New List(Of Form)
+        Dim timer As New Timer With {.Interval = 40}
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms
+                                       If Not f.Visible OrElse handled.Contains(f) Then Continue For
+                                       If f.GetType().Name = "MessageBoxForm" Then
+                                           handled.Add(f)
+                                           texts.Add(CStr(f.GetType().GetField("msgbox_text", Members).GetValue(f)))
+                                           f.DialogResult = answer
+                                           Exit For
+                                       ElseIf handler IsNot Nothing AndAlso f.GetType() Is formType Then
+                                           handled.Add(f)
+                                           handler(f)
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            action()
+            Pump()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return texts
+    End Function
+
+    ''' <summary>Lets the forms handle their pending messages (Load, layout, timers).</summary>
+    Public Sub Pump()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+            System.Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    ''' <summary>Clears the program's shared state before a test.</summary>
+    Public Sub Reset(ByVal databaseIndex As Integer)
+        AppState.CachedItems = New ArrayList
+        AppState.PendingItems = New ArrayList
+        AppState.RowCount = 0
+        AppState.Label = ""
+        DataSourceService.DatabaseIndex = databaseIndex
+    End Sub
+End Module
