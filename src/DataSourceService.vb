@@ -325,8 +325,8 @@ Public Class DataSourceService
     ''' </summary>
     ''' <param name="strQuery">Connection Query</param>
     Public Function LoadDataSourceNames(ByVal strQuery As String, ByVal dbindex As Integer) As ArrayList
-        ' dbindex 0 lists SQL Server tables, 1 lists INI files in a folder, 2 lists Access tables
-        ' and 3 lists FoxPro tables. Any other value returns an empty list. On an exception the
+        ' dbindex 0 lists SQL Server tables, 1 lists INI files in a folder, 2 lists FoxPro tables
+        ' and 3 lists Access tables. Any other value returns an empty list. On an exception the
         ' message is logged and whatever was collected so far is returned.
         Dim arAry As New ArrayList
         Try
@@ -348,9 +348,9 @@ Public Class DataSourceService
             End If
 
 
-            If dbindex = 3 Then
-                ' OdbcRegistry.PendingName is read as the FoxPro source each time this runs.
-                Dim strConstr As String = "Driver=Microsoft Visual FoxPro Driver;SourceDB=" & OdbcRegistry.PendingName
+            If dbindex = 2 Then
+                ' OdbcRegistry.PendingValue is read as the FoxPro source each time this runs.
+                Dim strConstr As String = "Driver=Microsoft Visual FoxPro Driver;SourceDB=" & OdbcRegistry.PendingValue
                 Using ODCcon As OdbcConnection = New OdbcConnection(strConstr)
                     ODCcon.Open()
                     Dim dtTables As New DataTable
@@ -368,10 +368,10 @@ Public Class DataSourceService
                 End Using
             End If
 
-            If dbindex = 2 Then
+            If dbindex = 3 Then
 
-                ' OdbcRegistry.PendingName is read as the Access file path each time this runs.
-                Dim strConstr As String = "Driver=Microsoft Access Driver (*.mdb);DBQ=" & OdbcRegistry.PendingName
+                ' OdbcRegistry.PendingValue is read as the Access file path each time this runs.
+                Dim strConstr As String = "Driver=Microsoft Access Driver (*.mdb);DBQ=" & OdbcRegistry.PendingValue
                 Using MSAcon As OdbcConnection = New OdbcConnection(strConstr)
                     Using objOleCmd As New OdbcCommand
                         MSAcon.Open()

@@ -9,7 +9,7 @@ Class DsnConfigurator
     ''' holds keyword=value pairs, each ended by a null character. The result is False when the
     ''' driver reports failure.
     ''' </summary>
-    <DllImport("ODBCCP32.dll", EntryPoint:="SQLConfigDataSource")> _
+    <DllImport("ODBCCP32.dll", EntryPoint:="SQLConfigDataSourceW", CharSet:=CharSet.Unicode)> _
     Private Shared Function SQLConfigDataSource(ByVal hWnd As IntPtr, ByVal request As _
         Integer, ByVal driver As String, ByVal attributes As String) As Boolean
     End Function
@@ -38,7 +38,7 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 3, "Driver=Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" _
+        Result = SQLConfigDataSource(hwnd, 3, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" _
             & DBPath & Chr(0))
         Return Result
     End Function
@@ -46,8 +46,8 @@ Class DsnConfigurator
 
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
-        ' SourceType=DBC tells the FoxPro driver that SourceDB names a database container file.
-        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "SourceDB=" & DBPath & Chr(0) & "SourceType=DBC" & Chr(0))
+        ' SourceType=DBC tells the FoxPro driver that DBQ names a database container file.
+        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0) & "SourceType=DBC" & Chr(0))
         Return Result
     End Function
     Public Function ConfigureSystemDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -62,7 +62,7 @@ Class DsnConfigurator
         Dim Result As Boolean
         Dim HL As IntPtr, aVal As Integer = 1
         HL = IntPtr.Zero
-        Result = SQLConfigDataSource(HL, 1, "Driver=Exa Development Driver (*.xhs)", "DSN=userdb.odb" & Chr(0) & "DBQ=userdb.odb" & Chr(0))
+        Result = SQLConfigDataSource(HL, 1, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
     Public Function RemoveSystemDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -70,7 +70,7 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 3, "Driver=Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 3, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
     Public Function RemoveDsnDetached(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean

@@ -37,7 +37,7 @@ Public Class MainForm
                         fieldValues = String.Concat(fieldValues, combo.SelectedItem, ",")
                         ' Each pick appends "[", the item and "].[". For example, picks A then B
                         ' give "[A].[[B].[".
-                        AppState.Label = String.Concat(AppState.Label, "[", combo.SelectedItem, "].[")
+                        AppState.Label = String.Concat(AppState.Label, "[", combo.SelectedItem.ToString, "].[")
                         selectedValue = combo.SelectedItem.ToString
                         mapper.SetCmbSelecteItem(fieldName, selectedValue)
                     End If

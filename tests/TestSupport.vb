@@ -11,7 +11,9 @@ Public Module Ui
 
     ''' <summary>A private field of the form (a control or a value).</summary>
     Public Function Field(Of T)(ByVal target As Object, ByVal name As String) As T
-        Return CType(target.GetType().GetField(name, Members).GetValue(target), T)
+        ' A WithEvents field is kept under its name with a leading underscore.
+        Dim found As FieldInfo = If(target.GetType().GetField(name, Members), target.GetType().GetField("_" & name, Members))
+        Return CType(found.GetValue(target), T)
     End Function
 
     Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
@@ -73,5 +75,9 @@ Public Module Ui
         AppState.RowCount = 0
         AppState.Label = ""
         DataSourceService.DatabaseIndex = databaseIndex
+        Dim data As New DataSourceService
+        data.DbUserName = ""
+        data.DbPassword = ""
+        data.DsnName = ""
     End Sub
 End Module
