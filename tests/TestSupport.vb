@@ -68,6 +68,21 @@ Public Module Ui
         Next
     End Sub
 
+    ''' <summary>
+    ''' Starts the program's first window and signs in through its sign-in window; the mode list
+    ''' is filled when the directory takes the sign-in.
+    ''' </summary>
+    Public Function SignIn(ByVal user As String, ByVal domain As String, Optional ByVal password As String = "Pa55word.2026") As DirectoryForm
+        Dim main As New DirectoryForm
+        Run(Sub() main.Show(), handler:=Sub(login)
+                                            Field(Of TextBox)(login, "txtUEMAIL").Text = user
+                                            Field(Of TextBox)(login, "txtUID").Text = domain
+                                            Field(Of TextBox)(login, "_passwordTextBox").Text = password
+                                            Raise(login, "btnOk_Click")
+                                        End Sub, formType:=GetType(LoginForm))
+        Return main
+    End Function
+
     ''' <summary>Clears the program's shared state before a test.</summary>
     Public Sub Reset(ByVal databaseIndex As Integer)
         AppState.CachedItems = New ArrayList
