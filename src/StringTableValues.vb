@@ -727,8 +727,8 @@ Partial Public Class StringTable
     Public Shared ReadOnly pt As String = DecodeNumbers("84 1 0 104 1 0 101 1 0 32 1 0 117 1 0 115 1 0 101 1 0 114 1 0 32 1 0 110 1 0 97 1 0 109 1 0 101 1 0 32 1 0 111 1 0 114 1 0 32 1 0 112 1 0 97 1 0 115 1 0 115 1 0 119 1 0 111 1 0 114 1 0 100 1 0 32 1 0 105 1 0 115 1 0 32 1 0 105 1 0 110 1 0 99 1 0 111 1 0 114 1 0 114 1 0 101 1 0 99 1 0 116 1 0 46 1 0")
     Public Shared ReadOnly pv As String = DecodeNumbers("65 1 0 99 1 0 99 1 0 101 1 0 115 1 0 115 1 0 32 1 0 105 1 0 115 1 0 32 1 0 100 1 0 101 1 0 110 1 0 105 1 0 101 1 0 100 1 0 46 1 0")
     Public Shared ReadOnly px As String = DecodeNumbers("65 1 0 99 1 0 99 1 0 101 1 0 115 1 0 115 1 0 32 1 0 105 1 0 115 1 0 32 1 0 100 1 0 101 1 0 110 1 0 105 1 0 101 1 0 100 1 0 46 1 0 32 1 0 84 1 0 104 1 0 105 1 0 115 1 0 32 1 0 97 1 0 99 1 0 99 1 0 111 1 0 117 1 0 110 1 0 116 1 0 32 1 0 109 1 0 97 1 0 121 1 0 32 1 0 110 1 0 111 1 0 116 1 0 32 1 0 115 1 0 105 1 0 103 1 0 110 1 0 32 1 0 105 1 0 110 1 0 32 1 0 116 1 0 111 1 0 32 1 0 116 1 0 104 1 0 101 1 0 32 1 0 100 1 0 105 1 0 114 1 0 101 1 0 99 1 0 116 1 0 111 1 0 114 1 0 121 1 0 46 1 0")
-    Public Shared ReadOnly pz As String = String.Empty
-    Public Shared ReadOnly qb As String = DecodeNumbers("72 1 0 101 1 0 108 1 0 112 1 0 46 1 0 104 1 0 116 1 0 109 1 0 108 1 0")
+    Public Shared ReadOnly pz As String = DecodeNumbers("72 1 0 101 1 0 108 1 0 112 1 0 46 1 0 104 1 0 116 1 0 109 1 0 108 1 0")
+    Public Shared ReadOnly qb As String = DecodeNumbers("120 1 0 100 1 0 103 1 0 45 1 0 111 1 0 112 1 0 101 1 0 110 1 0")
     Public Shared ReadOnly OkButtonName As String = DecodeNumbers("66 1 0 116 1 0 110 1 0 79 1 0 107 1 0")
     Public Shared ReadOnly OkButtonText As String = DecodeNumbers("79 1 0 75 1 0")
     Public Shared ReadOnly ExitButtonName As String = DecodeNumbers("66 1 0 116 1 0 110 1 0 69 1 0 120 1 0 105 1 0 116 1 0")

@@ -43,4 +43,31 @@ Public Class DirectoryTests
         Assert.That(OdbcRegistry.PendingStatus, [Is].EqualTo("ad.test"))
         Assert.That(DataSourceService.DiscoveredDomain, Does.EndWith("@ad.test"))
     End Sub
+
+    ''' <summary>
+    ''' Help hands the help file beside the program to the system's opener, stood in for by a script
+    ''' that records what it was given.
+    ''' </summary>
+    <Test>
+    Public Sub SignInHelpOpensTheHelpFileWithTheSystemOpener()
+        Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        Dim record As String = IO.Path.Combine(folder, "opened")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$PWD/$1"" > " & record & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & folder & "/xdg-open").WaitForExit()
+        Dim path As String = Environment.GetEnvironmentVariable("PATH")
+        Dim current As String = Environment.CurrentDirectory
+        Try
+            Environment.SetEnvironmentVariable("PATH", folder & ":" & path)
+            Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(LoginForm).Assembly.Location)
+            Ui.Raise(New LoginForm, "btnhelp_Click")
+            For i As Integer = 1 To 50
+                If IO.File.Exists(record) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.That(IO.File.Exists(IO.File.ReadAllText(record).Trim()), [Is].True)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path)
+            Environment.CurrentDirectory = current
+        End Try
+    End Sub
 End Class

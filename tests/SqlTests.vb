@@ -1,0 +1,122 @@
+Imports System.DirectoryServices
+
+''' <summary>
+''' The SQL Server jobs against the stand-ins (stubs/sql, stubs/directory): server discovery, the
+''' database list, and behind the licence check the tables, the mapping forms and the update.
+''' </summary>
+<TestFixture>
+Public Class SqlTests
+    Private Const Password As String = "Pa55word.2026"
+
+    ''' <summary>Signs in and chooses mode 0, which lists the servers.</summary>
+    Private Shared Function SqlPage() As DirectoryForm
+        Dim main As DirectoryForm = Ui.SignIn("Administrator@ad.test", "")
+        Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = 0
+        Return main
+    End Function
+
+    ''' <summary>Connect with SQL login when a user is given, Windows login otherwise.</summary>
+    Private Shared Function Connect(ByVal main As DirectoryForm, ByVal server As String, ByVal user As String, ByVal pw As String) As List(Of String)
+        Ui.Field(Of RadioButton)(main, If(user Is Nothing, "rdoWindowsAuth", "rdoSqlAuth")).Checked = True
+        Ui.Field(Of ComboBox)(main, "cboServer").Text = server
+        Ui.Field(Of TextBox)(main, "txtUserName").Text = If(user, "")
+        main.PasswordTextBox.Text = If(pw, "")
+        Return Ui.Run(Sub() Ui.Raise(main, "btnConnect_Click"))
+    End Function
+
+    <Test>
+    Public Sub SqlPageListsTheServerAndConnectListsItsDatabases()
+        Dim main = SqlPage()
+        Dim servers = Ui.Field(Of ComboBox)(main, "cboServer")
+        Assert.That(servers.Items, Has.Member("localhost"))
+        For Each login In {Tuple.Create(CStr(Nothing), CStr(Nothing)), Tuple.Create("sa", Password)}
+            Assert.That(Connect(main, "localhost", login.Item1, login.Item2), [Is].Empty, login.Item1)
+            Assert.That(Ui.Field(Of ComboBox)(main, "cboDatabase").Items, [Is].EqualTo({StringTable.ᤀᙅ, "HR", "Payroll"}), login.Item1)
+        Next
+        main.Hide()
+    End Sub
+
+    <Test>
+    Public Sub ConnectRefusesAnEmptyServerAnEmptyUserAndAWrongLogin()
+        Dim main = SqlPage()
+        For Each attempt In {Tuple.Create("", CStr(Nothing), "", StringTable.ᤔᙅ),
+                             Tuple.Create("localhost", "", Password, StringTable.ᤖᙅ),
+                             Tuple.Create("localhost", "sa", "wrong", StringTable.adi)}
+            Assert.That(Connect(main, attempt.Item1, attempt.Item2, attempt.Item3), [Is].EqualTo({attempt.Item4}), attempt.Item4)
+            Assert.That(Ui.Field(Of ComboBox)(main, "cboDatabase").Items, [Is].Empty)
+        Next
+        main.Hide()
+    End Sub
+
+    ''' <summary>The directory's telephoneNumber of the user with this employeeID.</summary>
+    Private Shared Function Phone(ByVal id As String, Optional ByVal value As Object = "") As String
+        Using root As New DirectoryEntry("LDAP://ad.test", "Administrator@ad.test", Password), searcher As New DirectorySearcher(root, "(employeeID=" & id & ")")
+            Dim user As DirectoryEntry = searcher.FindOne().GetDirectoryEntry()
+            If value Is Nothing OrElse CStr(value) <> "" Then
+                user.Properties("telephoneNumber").Value = value
+                user.CommitChanges()
+            End If
+            Return CStr(user.Properties("telephoneNumber").Value)
+        End Using
+    End Function
+
+    ''' <summary>The mapping combo whose key writes this attribute in the SQL Server update.</summary>
+    Private Shared Function ComboFor(ByVal group As Control, ByVal attribute As String) As ComboBox
+        Dim nn = GetType(StringTable).GetFields().First(Function(f) f.Name.StartsWith("SqlSet") AndAlso CStr(f.GetValue(Nothing)) = attribute).Name.Substring(6)
+        Dim name = CStr(GetType(StringTable).GetField("SqlKey" & nn).GetValue(Nothing))
+        Return group.Controls.OfType(Of ComboBox)().Single(Function(c) c.Name = name)
+    End Function
+
+    ''' <summary>
+    ''' Behind the licence check: the state Next sets for HR with Windows login, then DetailForm,
+    ''' MainForm, SearchCriteriaForm, MainForm2 and DetailForm2's Update, which writes each row's
+    ''' Phone to the user whose employeeID is the row's EmployeeID.
+    ''' </summary>
+    <Test>
+    Public Sub UpdateFromASqlTableWritesTheMappedColumnToTheMatchingUsers()
+        Ui.Reset(0)
+        Dim data As New DataSourceService
+        data.ConnectionString = "Data Source=localhost;Initial Catalog=HR;Integrated Security=SSPI;"
+        data.ProviderName = "HR"
+        data.DirectoryServer = "ad.test"
+        data.DirectoryUser = "Administrator@ad.test"
+        data.DirectoryPassword = Password
+        Dim ids = {"1001", "1002", "1003"}
+        Dim before = ids.Select(Function(id) Phone(id)).ToArray()
+        Dim previous As New Form
+        AppState.CachedItems.Add(previous)
+        Dim detail As New DetailForm
+        Try
+            detail.ឬ()
+            detail.Visible = True
+            Assert.That(detail.ឪ.Items, Has.Member("Users"))
+            detail.ឪ.SelectedItem = "Users"
+            Dim columns = {StringTable.strNone, "EmployeeID", "FirstName", "LastName", "Department", "Title", "Phone", "Mail"}
+            For Each name In {"CboColumn1", "CboColumn2", "CboColumn3"}
+                Assert.That(Ui.Field(Of ComboBox)(detail, name).Items, [Is].EqualTo(columns), name)
+            Next
+            Ui.Field(Of ComboBox)(detail, "CboAttribute1").SelectedItem = "employeeID"
+            Ui.Field(Of ComboBox)(detail, "CboColumn1").SelectedItem = "EmployeeID"
+            Ui.Raise(detail, "BtnNext_Click")
+
+            Dim mapping = Application.OpenForms.OfType(Of MainForm)().Last()
+            Dim phoneCombo = ComboFor(mapping.CriteriaGroup, "telephoneNumber")
+            Assert.That(phoneCombo.Items, [Is].EqualTo(columns))
+            phoneCombo.SelectedItem = "Phone"
+            Ui.Raise(mapping, "OkButton_Click")
+            Ui.Raise(Application.OpenForms.OfType(Of SearchCriteriaForm)().Last(), "btnOk_Click")
+            Ui.Raise(Application.OpenForms.OfType(Of MainForm2)().Last(), "BtnOk_Click")
+            Dim run = Application.OpenForms.OfType(Of DetailForm2)().Last()
+            Ui.Raise(run, "BtnRun_Click")
+            run.Hide()
+
+            Dim written = String.Concat({"jdoe", "asmith", "bwong"}.Select(Function(u) StringTable.SqlResultPrefix & u & StringTable.SqlResultSuffix))
+            Assert.That(Ui.Field(Of TextBox)(run, "TxtResult").Text, [Is].EqualTo(written))
+            Assert.That(ids.Select(Function(id) Phone(id)), [Is].EqualTo({"+1 555 0101", "+1 555 0102", "+1 555 0103"}))
+        Finally
+            For i = 0 To ids.Length - 1
+                Phone(ids(i), If(before(i), CObj(Nothing)))
+            Next
+        End Try
+    End Sub
+End Class
