@@ -21,7 +21,7 @@ build "$OUT/lib/libtextxls.so" "$HERE/textxls/textxls.c" -lfreexl -lodbcinst
 # Drivers: replace our sections, keep everyone else's (e.g. [SQL Server]).
 INST=$OUT/odbcinst.ini
 touch "$INST" "$OUT/odbc.ini"
-awk '/^\[/ { skip = ($0 ~ /^\[(Microsoft Access Driver \(\*\.mdb\)|Microsoft Visual FoxPro Driver|Exa Development Driver \(\*\.xhs\)|Oracle ODBC Driver)\]$/) } !skip' "$INST" > "$INST.tmp"
+awk '/^\[/ { skip = ($0 ~ /^\[(Microsoft Access Driver \(\*\.mdb(, \*\.accdb)?\)|Microsoft Visual FoxPro Driver|Exa Development Driver \(\*\.xhs\)|Oracle ODBC Driver)\]$/) } !skip' "$INST" > "$INST.tmp"
 cat >> "$INST.tmp" <<X
 [Microsoft Access Driver (*.mdb)]
 Driver=$OUT/lib/libmdbshim.so
@@ -38,8 +38,16 @@ Setup=$OUT/lib/libodbcsetup.so
 [Oracle ODBC Driver]
 Setup=$OUT/lib/libodbcsetup.so
 
+[Microsoft Access Driver (*.mdb, *.accdb)]
+Driver=$OUT/lib/libmdbshim.so
+Setup=$OUT/lib/libodbcsetup.so
+
 X
 mv "$INST.tmp" "$INST"
+
+# A Windows user profile comes with the user DSN "MS Access Database" (of the driver above, which
+# none of the program's modes lists); it is added the same way.
+ODBCSYSINI=$OUT ODBCINI=$OUT/odbc.ini python3 -c 'import ctypes; ctypes.CDLL("libodbcinst.so.2").SQLConfigDataSource(None, 1, b"Microsoft Access Driver (*.mdb, *.accdb)", b"DSN=MS Access Database\0\0")'
 
 # Sample data: a folder of .ini tables, a workbook, an Access file (node-adodb's example, MIT).
 cp "$HERE/sample/users.ini" "$OUT/sample/folder/users.ini"

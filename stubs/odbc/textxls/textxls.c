@@ -258,7 +258,7 @@ SQLRETURN SQL_API SQLExecDirect(SQLHSTMT hs, SQLCHAR *sql, SQLINTEGER len)
         while (*p && !strchr(" ;", *p) && o < name + sizeof name - 1) *o++ = *p++;
     *o = 0;
     if (!isdir(s->dbc->path)) return load_xls(s, s->dbc->path, name);
-    if (strchr(name, '/')) return fail(s, "42S02", "Table not found: %s", name);
+    if (name[0] == '/') return load_csv(s, name);   /* a table named by its full path */
     snprintf(file, sizeof file, "%s/%s", s->dbc->path, name);
     return load_csv(s, file);
 }
