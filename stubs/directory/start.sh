@@ -54,8 +54,12 @@ SAM=$S/private/sam.ldb
     echo "$ldif" | ldbmodify -H "$SAM" >/dev/null
   done
 } < "$HERE/users.tsv"
-# The Administrator gets a sign-in name with the domain too, as samba-tool gives the users it creates.
-printf 'dn: CN=Administrator,CN=Users,DC=ad,DC=test\nchangetype: modify\nreplace: userPrincipalName\nuserPrincipalName: Administrator@ad.test\n' | ldbmodify -H "$SAM" >/dev/null
+# Every account gets a sign-in name with the domain, as samba-tool gives the users it creates (the
+# built-in ones have none), so whichever account a search finds first carries the domain.
+ldbsearch -H "$SAM" '(&(objectClass=user)(!(userPrincipalName=*)))' sAMAccountName | awk '
+  /^dn: / { dn = substr($0, 5) }
+  /^sAMAccountName: / { printf "dn: %s\nchangetype: modify\nreplace: userPrincipalName\nuserPrincipalName: %s@ad.test\n\n", dn, substr($0, 17) }' |
+  ldbmodify -H "$SAM" >/dev/null
 
 # 4. ad.test resolves to the proxy, not to samba.
 grep -qE '^127\.0\.0\.2[[:space:]]+ad\.test([[:space:]]|$)' /etc/hosts || echo '127.0.0.2 ad.test' >> /etc/hosts
