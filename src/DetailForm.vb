@@ -8,8 +8,9 @@ Public Class DetailForm
     Public Sub New()
         InitializeComponent()
         CboAttribute1.Items.AddRange(dataService.GetSupportedFields().ToArray())
-        CboAttribute2.Items.AddRange(dataService.GetFieldOptions().ToArray())
-        CboAttribute3.Items.AddRange(dataService.GetFieldOptions().ToArray())
+        Dim options() As Object = dataService.GetFieldOptions().ToArray()
+        CboAttribute2.Items.AddRange(options)
+        CboAttribute3.Items.AddRange(options)
         CboAttribute1.SelectedIndex = 0
         CboAttribute2.SelectedIndex = 0
         CboAttribute3.SelectedIndex = 0

@@ -47,12 +47,6 @@ Public Class OdbcTests
         Return dsn
     End Function
 
-    Private Shared Function ListPage(mode As Integer) As DirectoryForm
-        Dim main = Ui.SignIn("Administrator@ad.test", "")
-        Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = mode
-        Return main
-    End Function
-
     Private Shared Function Save(main As DirectoryForm, name As String, Optional source As String = Nothing) As List(Of String)
         If name IsNot Nothing Then Ui.Field(Of TextBox)(main, "txtSourceName").Text = name
         If source IsNot Nothing Then Ui.Field(Of TextBox)(main, "txtPath").Text = source
@@ -72,13 +66,13 @@ Public Class OdbcTests
 
     <Test>
     Public Sub AListModeWithNoDataSourcesShowsAnEmptyList()
-        Assert.That(Rows(ListPage(1)), [Is].Empty)
+        Assert.That(Rows(Ui.ModePage(1)), [Is].Empty)
     End Sub
 
     <Test>
     Public Sub ListPageShowsAddsRenamesRepointsAndDeletesInEachMode()
         Dim existing = {Nothing, AddDsn(1), AddDsn(2), AddDsn(3)}
-        Dim main = ListPage(1)
+        Dim main = Ui.ModePage(1)
         For mode = 1 To 3
             Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = mode
             Assert.That(Rows(main), Has.Member(Join(existing(mode), "|")).And.No.Member(Join(existing(mode Mod 3 + 1), "|")))
@@ -100,7 +94,7 @@ Public Class OdbcTests
     <Test>
     Public Sub SaveRefusesMissingUnknownAndDuplicateSourcesAndCancelRestoresThePage()
         Dim dsn = AddDsn(1)
-        Dim main = ListPage(1)
+        Dim main = Ui.ModePage(1)
         Dim count = Rows(main).Count
         For Each attempt In {({"", NewSource(1), StringTable.ᙊᙆ}), ({NewName(1), "", StringTable.ᙊᙆ}), ({NewName(1), dsn(1) & "x", StringTable.ᙈᙆ}),
                              ({dsn(0), NewSource(1), StringTable.ᙆᙆ}), ({NewName(1), dsn(1), StringTable.ᙄᙆ})}
@@ -125,7 +119,7 @@ Public Class OdbcTests
         Dim dialogForm = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
         Dim filters As New List(Of String)
         AddDsn(1)
-        Dim main = ListPage(1)
+        Dim main = Ui.ModePage(1)
         For mode = 1 To 3
             Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = mode
             Dim target = NewSource(mode)
@@ -206,10 +200,6 @@ Public Class OdbcTests
         Next
     End Sub
 
-    Private Shared Function Opened(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T)().Last()
-    End Function
-
     Private Shared Function User(id As String) As DirectoryEntry
         Return New DirectorySearcher(New DirectoryEntry("LDAP://ad.test", "Administrator@ad.test", Password), "(employeeID=" & id & ")").FindOne().GetDirectoryEntry()
     End Function
@@ -236,14 +226,14 @@ Public Class OdbcTests
         keyColumn.SelectedItem = key
         Ui.Field(Of ComboBox)(detail, "CboAttribute1").SelectedItem = "employeeID"
         Ui.Raise(detail, "BtnNext_Click")
-        Dim mainForm = Opened(Of MainForm)()
+        Dim mainForm = Ui.Opened(Of MainForm)()
         Dim combo = CType(mainForm.CriteriaGroup.Controls.Find(StringTable.OdbcKey03, True)(0), ComboBox)
         Assert.That(combo.Items, Has.Member(column))
         combo.SelectedItem = column
         Ui.Raise(mainForm, "OkButton_Click")
-        Ui.Raise(Opened(Of SearchCriteriaForm)(), "btnOk_Click")
-        Ui.Raise(Opened(Of MainForm2)(), "BtnOk_Click")
-        Dim run = Opened(Of DetailForm2)()
+        Ui.Raise(Ui.Opened(Of SearchCriteriaForm)(), "btnOk_Click")
+        Ui.Raise(Ui.Opened(Of MainForm2)(), "BtnOk_Click")
+        Dim run = Ui.Opened(Of DetailForm2)()
         Dim users = ids.Split(","c).Select(AddressOf User).ToList()
         Dim before = users.Select(Function(u) u.Properties(StringTable.OdbcSet03).Value).ToList()
         Dim write = Sub(u As DirectoryEntry, value As Object)

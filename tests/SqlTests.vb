@@ -8,13 +8,6 @@ Imports System.DirectoryServices
 Public Class SqlTests
     Private Const Password As String = "Pa55word.2026"
 
-    ''' <summary>Signs in and chooses mode 0, which lists the servers.</summary>
-    Private Shared Function SqlPage() As DirectoryForm
-        Dim main As DirectoryForm = Ui.SignIn("Administrator@ad.test", "")
-        Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = 0
-        Return main
-    End Function
-
     ''' <summary>Connect with SQL login when a user is given, Windows login otherwise.</summary>
     Private Shared Function Connect(ByVal main As DirectoryForm, ByVal server As String, ByVal user As String, ByVal pw As String) As List(Of String)
         Ui.Field(Of RadioButton)(main, If(user Is Nothing, "rdoWindowsAuth", "rdoSqlAuth")).Checked = True
@@ -26,7 +19,7 @@ Public Class SqlTests
 
     <Test>
     Public Sub SqlPageListsTheServerAndConnectListsItsDatabases()
-        Dim main = SqlPage()
+        Dim main = Ui.ModePage(0)
         Dim servers = Ui.Field(Of ComboBox)(main, "cboServer")
         Assert.That(servers.Items, Has.Member("localhost"))
         For Each login In {Tuple.Create(CStr(Nothing), CStr(Nothing)), Tuple.Create("sa", Password)}
@@ -38,7 +31,7 @@ Public Class SqlTests
 
     <Test>
     Public Sub ConnectRefusesAnEmptyServerAnEmptyUserAndAWrongLogin()
-        Dim main = SqlPage()
+        Dim main = Ui.ModePage(0)
         For Each attempt In {Tuple.Create("", CStr(Nothing), "", StringTable.ᤔᙅ),
                              Tuple.Create("localhost", "", Password, StringTable.ᤖᙅ),
                              Tuple.Create("localhost", "sa", "wrong", StringTable.adi)}
@@ -99,14 +92,14 @@ Public Class SqlTests
             Ui.Field(Of ComboBox)(detail, "CboColumn1").SelectedItem = "EmployeeID"
             Ui.Raise(detail, "BtnNext_Click")
 
-            Dim mapping = Application.OpenForms.OfType(Of MainForm)().Last()
+            Dim mapping = Ui.Opened(Of MainForm)()
             Dim phoneCombo = ComboFor(mapping.CriteriaGroup, "telephoneNumber")
             Assert.That(phoneCombo.Items, [Is].EqualTo(columns))
             phoneCombo.SelectedItem = "Phone"
             Ui.Raise(mapping, "OkButton_Click")
-            Ui.Raise(Application.OpenForms.OfType(Of SearchCriteriaForm)().Last(), "btnOk_Click")
-            Ui.Raise(Application.OpenForms.OfType(Of MainForm2)().Last(), "BtnOk_Click")
-            Dim run = Application.OpenForms.OfType(Of DetailForm2)().Last()
+            Ui.Raise(Ui.Opened(Of SearchCriteriaForm)(), "btnOk_Click")
+            Ui.Raise(Ui.Opened(Of MainForm2)(), "BtnOk_Click")
+            Dim run = Ui.Opened(Of DetailForm2)()
             Ui.Raise(run, "BtnRun_Click")
             run.Hide()
 

@@ -83,6 +83,18 @@ Public Module Ui
         Return main
     End Function
 
+    ''' <summary>Signs in as the Administrator and chooses the mode in the first window.</summary>
+    Public Function ModePage(ByVal mode As Integer) As DirectoryForm
+        Dim main As DirectoryForm = SignIn("Administrator@ad.test", "")
+        Field(Of ComboBox)(main, "cboMode").SelectedIndex = mode
+        Return main
+    End Function
+
+    ''' <summary>The form of that type the program opened last.</summary>
+    Public Function Opened(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().Last()
+    End Function
+
     ''' <summary>Clears the program's shared state before a test.</summary>
     Public Sub Reset(ByVal databaseIndex As Integer)
         AppState.CachedItems = New ArrayList
