@@ -215,6 +215,8 @@ Public Class OdbcTests
         OdbcRegistry.PendingName = dsn(0)
         OdbcRegistry.PendingValue = dsn(1)
         AppState.CachedItems.Add(New Form)
+        Dim log = DataSourceService.LogFilePath & StringTable.zk, logSize = Function() If(File.Exists(log), New FileInfo(log).Length, 0L)
+        Dim logBefore = logSize()
         Dim detail As New DetailForm With {.Visible = True}
         detail.ឬ()
         ' A folder's tables are listed as the folder gives its files: here, full paths.
@@ -244,6 +246,7 @@ Public Class OdbcTests
             users.ForEach(Sub(u) write(u, "before the update"))
             Ui.Run(Sub() Ui.Raise(run, "BtnRun_Click"))
             Assert.That(ids.Split(","c).Select(Function(id) User(id).Properties(StringTable.OdbcSet03).Value), [Is].EqualTo(values.Split("|"c)))
+            Assert.That(logSize(), [Is].EqualTo(logBefore), "error log")
         Finally
             For i = 0 To users.Count - 1
                 write(User(ids.Split(","c)(i)), before(i))

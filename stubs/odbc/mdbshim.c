@@ -1,6 +1,7 @@
 /* Stands in for the Windows "Microsoft Access Driver (*.mdb)": a thin layer over Debian's mdbtools
    ODBC driver (libmdbodbc, linked below it; every other call goes straight to it). It fills the
-   column-name lengths mdbtools leaves unset and hands mdbtools the DBQ of a DSN connection. */
+   column-name lengths mdbtools leaves unset, hands mdbtools the DBQ of a DSN connection and lists
+   SQLMoreResults among its functions. */
 #define _GNU_SOURCE
 #include <dlfcn.h>
 #include <string.h>
@@ -35,4 +36,22 @@ SQLRETURN SQL_API SQLDriverConnect(SQLHDBC h, SQLHWND w, SQLCHAR *in, SQLSMALLIN
             snprintf(conn, sizeof conn, "DBQ=%s", path);
     }
     return real(h, w, (SQLCHAR *)conn, SQL_NTS, out, outmax, outlen, done);
+}
+
+/* mdbtools' SQLMoreResults answers SQL_NO_DATA (one result set per statement), but its function
+   list leaves it out, so the driver manager refuses the call with IM001 (e.g. when a reader with
+   unread rows is closed). The list here names it. */
+SQLRETURN SQL_API SQLGetFunctions(SQLHDBC h, SQLUSMALLINT id, SQLUSMALLINT *supported)
+{
+    SQLRETURN (*real)(SQLHDBC, SQLUSMALLINT, SQLUSMALLINT *) = dlsym(RTLD_NEXT, "SQLGetFunctions");
+    SQLRETURN r = real(h, id, supported);
+    if (SQL_SUCCEEDED(r) && supported) {
+        if (id == SQL_API_ODBC3_ALL_FUNCTIONS)
+            supported[SQL_API_SQLMORERESULTS >> 4] |= 1 << (SQL_API_SQLMORERESULTS & 0xF);
+        else if (id == SQL_API_ALL_FUNCTIONS)
+            supported[SQL_API_SQLMORERESULTS] = SQL_TRUE;
+        else if (id == SQL_API_SQLMORERESULTS)
+            *supported = SQL_TRUE;
+    }
+    return r;
 }
