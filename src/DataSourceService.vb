@@ -296,6 +296,9 @@ Public Class DataSourceService
                 dirEntry.Dispose()
                 Return False
             End If
+        Finally
+            dirSearcher.Dispose()
+            dirEntry.Dispose()
         End Try
 
         ' True means the bind and the search succeeded with the given user name and password.
@@ -404,7 +407,8 @@ Public Class DataSourceService
                 ' GetFiles throws and the list is returned empty.
                 Dim folderPath As String = OdbcRegistry.PendingValue
                 Dim fileImages As String() = IO.Directory.GetFiles(folderPath, "*.ini")
-                Dim fileVideos As String() = IO.Directory.GetFiles(folderPath, "*.INI")
+                ' A file the first search found (where names ignore case) is not taken twice.
+                Dim fileVideos As String() = IO.Directory.GetFiles(folderPath, "*.INI").Except(fileImages).ToArray()
                 ' The size given is the upper index, so 2 and 3 files give bound 4 and length 5.
                 ' With no files the bound is -1 and the array is empty.
                 Dim fileAll As String() = New String(fileImages.Length + fileVideos.Length - 1) {}
@@ -566,6 +570,7 @@ Public Class DataSourceService
         Dim objAD As DataSourceService
         Dim strFilterDN As String
         Dim deSearchRoot As DirectoryEntry
+        Dim found As SearchResultCollection = Nothing
         Try
 
             ' This new instance sees the shared DirectoryServer, DirectoryUser and
@@ -575,7 +580,8 @@ Public Class DataSourceService
             deSearchRoot = New DirectoryEntry(strSchemeGroup, objAD.DirectoryUser, objAD.DirectoryPassword)
             Dim dsSearcher As DirectorySearcher = New DirectorySearcher(deSearchRoot)
             dsSearcher.Filter = ("(&(objectClass=user))")
-            For Each oEntry As SearchResult In dsSearcher.FindAll
+            found = dsSearcher.FindAll
+            For Each oEntry As SearchResult In found
                 Dim deTemp As DirectoryEntry = oEntry.GetDirectoryEntry
                 ' If the property holds several values the last one wins. If it holds none,
                 ' DiscoveredDomain keeps its earlier value.
@@ -583,16 +589,19 @@ Public Class DataSourceService
                     DiscoveredDomain = obj.ToString
                 Next
                 Dim strDN As String = deTemp.Path
-                ' The first "DC" anywhere in the path marks the start. If there is none, Substring
-                ' throws and the error is logged.
-                Dim indx As Integer = strDN.IndexOf("DC")
+                ' The first "DC=" in the path marks the start. If there is none, Substring throws
+                ' and the error is logged.
+                Dim indx As Integer = strDN.IndexOf("DC=")
                 strFilterDN = strDN.Substring(indx).Replace("DC=", "").Replace(","c, "."c)
                 OdbcRegistry.PendingStatus = strFilterDN
+                deTemp.Dispose()
                 Exit For
             Next
         Catch ex As Exception
             Dim ErrorLogtxt As New ErrorLogger
             ErrorLogtxt.AppendLogLine(LogFilePath, ex.Message.ToString())
+        Finally
+            If found IsNot Nothing Then found.Dispose()
         End Try
 
     End Sub

@@ -212,7 +212,7 @@ Public Class DirectoryForm
             ' results {A, X}, A matches item 0 and moves the index to 1, then X differs from B, so
             ' the list is shown. An empty result leaves it False and shows the error box instead.
             For Each database As String In databases
-                If database = cboServer.Items(serverIndex).ToString() Then
+                If serverIndex < cboServer.Items.Count AndAlso database = cboServer.Items(serverIndex).ToString() Then
                     serverIndex += 1
                     hasDatabases = False
                 Else
@@ -633,14 +633,14 @@ Public Class DirectoryForm
                         txtSourceName.Clear()
                         txtPath.Clear()
                         btnNext.Enabled = True
+                        isModifying = False
                     Else
                         If pathIsNew <> True Then
                             System.Windows.Forms.MessageBox.Show(StringTable.ᥰᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                         End If
                         btnCancelEdit.Enabled = True
                     End If
-                End If
-                If nameIsNew = True AndAlso pathIsNew <> False Then
+                ElseIf nameIsNew = True AndAlso pathIsNew <> False Then
                     dsnSetup = New DsnConfigurator()
                     If DataSourceService.DatabaseIndex = 1 Then
                         dsnSetup.AddSystemDsn(txtSourceName.Text, txtPath.Text, Me)

@@ -195,14 +195,15 @@ Public Class DirectoryMapper
     ''' <summary>
     ''' Updates every directory entry that matches the reader's current row and returns the summary
     ''' of users written. The reader must already be positioned on a row, since this method never
-    ''' calls Read. The outer Catch swallows every exception, including the validation errors thrown
-    ''' below. A failure therefore shows only as a shorter summary: users committed before it are
-    ''' still listed, because ResultText is refreshed after each commit.
+    ''' calls Read. The outer Catch logs every exception, including the validation errors thrown
+    ''' below, and ends this row: users committed before it are still listed, because ResultText is
+    ''' refreshed after each commit.
     ''' </summary>
     Public Function CreateDuplicatebyDataReader(ByVal dr As SqlClient.SqlDataReader) As String
         ' Cleared on entry, so the returned text describes only this call.
         ResultText = ""
         Dim strResult As String = ""
+        Dim results As SearchResultCollection = Nothing
 
         Try
             ' The search root is bound with the credentials from the settings. Entries obtained
@@ -269,7 +270,8 @@ Public Class DirectoryMapper
             Dim sr As SearchResult
             ' Every entry the filter matches receives the same row's values. If nothing matches,
             ' no entry is touched and the summary stays empty.
-            For Each sr In mySearcher.FindAll
+            results = mySearcher.FindAll
+            For Each sr In results
                 If (Not sr Is Nothing) Then
 
                     Dim _DirectoryEntry As DirectoryEntry = sr.GetDirectoryEntry()
@@ -618,9 +620,10 @@ Public Class DirectoryMapper
                                     Dim ticks As Long = expirationDate.ToFileTimeUtc()
                                     ' The 64-bit count is split into two 32-bit halves. For
                                     ' example, ticks of 12884901893 (3 × 4294967296 + 5) give
-                                    ' HighPart 3 and LowPart 5.
+                                    ' HighPart 3 and LowPart 5. LowPart keeps the low half's bits
+                                    ' as a signed value, so a half above 2147483647 is negative.
                                     value.HighPart = CInt(ticks >> 32)
-                                    value.LowPart = CInt(ticks And &HFFFFFFFFL)
+                                    value.LowPart = CInt((ticks << 32) >> 32)
                                     _DirectoryEntry.Properties(StringTable.SqlDateWrite49).Value = value
                                 Catch
                                     Throw New Exception("")
@@ -716,6 +719,7 @@ Public Class DirectoryMapper
                     ' in this single call. A throw anywhere above leaves the entry unchanged on
                     ' the server.
                     _DirectoryEntry.CommitChanges()
+                    _DirectoryEntry.Dispose()
                     _DirectoryEntry = Nothing
                     attributesValueArr = Nothing
 
@@ -728,7 +732,11 @@ Public Class DirectoryMapper
                 mySearcher = Nothing
             Next sr
 
-        Catch
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(DataSourceService.LogFilePath, ex.Message.ToString())
+        Finally
+            If results IsNot Nothing Then results.Dispose()
         End Try
 
         ' Returns "" when nothing matched or when the first matching entry failed.
@@ -736,15 +744,15 @@ Public Class DirectoryMapper
     End Function
 
     ''' <summary>
-    ''' Same update, reading from an ODBC reader. There are three differences. The expiry column is
+    ''' Same update, reading from an ODBC reader. There are two differences. The expiry column is
     ''' parsed from text and passes through a day-count conversion. An empty expiry leaves the
-    ''' attribute unchanged. The summary is copied into ResultText only after every match has been
-    ''' processed, so any failure returns "" even if earlier users were already committed.
+    ''' attribute unchanged.
     ''' </summary>
     Public Function CreateDuplicatebyDataReaderODBC(ByVal dr As System.Data.Odbc.OdbcDataReader) As String
         ' Cleared on entry, so the returned text describes only this call.
         ResultText = ""
         Dim strResult As String = ""
+        Dim results As SearchResultCollection = Nothing
         Try
             ' The search root is bound with the credentials from the settings. Entries returned by
             ' the search are modified through that connection.
@@ -806,7 +814,8 @@ Public Class DirectoryMapper
             Dim sr As SearchResult
             ' Every matching entry gets the same row; no match means no change and an empty
             ' result.
-            For Each sr In mySearcher.FindAll
+            results = mySearcher.FindAll
+            For Each sr In results
                 If (Not sr Is Nothing) Then
 
                     Dim _DirectoryEntry As DirectoryEntry = sr.GetDirectoryEntry()
@@ -1148,14 +1157,14 @@ Public Class DirectoryMapper
                                         Dim value As ActiveDs.IADsLargeInteger = CType(_DirectoryEntry.Properties(StringTable.OdbcDateRead48).Value, ActiveDs.IADsLargeInteger)
                                         Dim ticks As Long = edate.ToFileTimeUtc
                                         value.HighPart = CInt(ticks >> 32)
-                                        value.LowPart = CInt(ticks And &HFFFFFFFFL)
+                                        value.LowPart = CInt((ticks << 32) >> 32)
                                         ' Recombines the two halves into one tick count and
                                         ' converts it to an OLE Automation day count. There are
                                         ' 864000000000 ticks in a day, and 109205 days lie between
                                         ' 1601-01-01 and 1899-12-30. For example, a tick count of
                                         ' 94353120000000000 (exactly 109205 days) gives 0, which
                                         ' is 1899-12-30 at midnight.
-                                        Dim mydate As Double = Convert.ToDouble((4294967296.0 * value.HighPart + value.LowPart) / 864000000000.0 - 109205)
+                                        Dim mydate As Double = Convert.ToDouble((4294967296.0 * value.HighPart + (value.LowPart And &HFFFFFFFFL)) / 864000000000.0 - 109205)
                                         Dim rtdate As New Date(1899, 12, 30, 0, 0, 0, 0)
                                         Dim days As Integer = CInt(Math.Truncate(mydate))
                                         ' The fractional day becomes whole seconds, so sub-second
@@ -1181,10 +1190,10 @@ Public Class DirectoryMapper
                                         ' set just above.
                                         Dim newday As Long = rtdate.ToFileTimeUtc
                                         value.HighPart = CInt(newday >> 32)
-                                        value.LowPart = CInt(newday And &HFFFFFFFFL)
+                                        value.LowPart = CInt((newday << 32) >> 32)
                                         _DirectoryEntry.Properties(StringTable.OdbcDateWrite48).Value = value
 
-                                        Dim ticks2 As Long = (CType(value.HighPart, Long) << 32) + value.LowPart
+                                        Dim ticks2 As Long = (CType(value.HighPart, Long) << 32) + (value.LowPart And &HFFFFFFFFL)
                                         Dim utcExpiration As DateTime = DateTime.FromFileTimeUtc(ticks2)
                                     Catch
                                         Throw New Exception(StringTable.OdbcDateError48)
@@ -1218,7 +1227,7 @@ Public Class DirectoryMapper
                                     _DirectoryEntry.Properties(StringTable.OdbcPwdReset50).Value = 0
                                 End If
 
-                                If dr(C_Origin.SourceColumn50).ToString().ToLower() = "0".ToLower() Then
+                                If dr(C_Origin.SourceColumn50).ToString().Trim().ToLower() = "0".ToLower() Then
                                     _DirectoryEntry.Properties(StringTable.OdbcPwdKeep50).Value = -1
                                 End If
                             Case StringTable.OdbcKey51
@@ -1281,22 +1290,27 @@ Public Class DirectoryMapper
                     ' Sends every cached change for this entry at once. An earlier throw means
                     ' none of them reach the server.
                     _DirectoryEntry.CommitChanges()
+                    _DirectoryEntry.Dispose()
                     _DirectoryEntry = Nothing
                     attributesValueArr = Nothing
+                    ' Refreshed after every commit, so a later failure still returns the users
+                    ' already saved.
+                    ResultText = strResult
 
                 End If
             Next sr
 
             entry = Nothing
             mySearcher = Nothing
-            ' Reached only when every match succeeded. Any exception skips this line, and the
-            ' method returns "".
-            ResultText += strResult
 
-        Catch
+        Catch ex As Exception
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(DataSourceService.LogFilePath, ex.Message.ToString())
+        Finally
+            If results IsNot Nothing Then results.Dispose()
         End Try
 
-        ' The summary of users committed by this call, or "" after any failure.
+        ' The summary of users committed by this call.
         Return ResultText
 
     End Function

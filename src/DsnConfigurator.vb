@@ -76,7 +76,7 @@ Class DsnConfigurator
     Public Function RemoveDsnDetached(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
-        Result = SQLConfigDataSource(hwnd, 3, "Oracle ODBC Driver", "DSN=" & DSName & Chr(0) & "Database" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 3, "Oracle ODBC Driver", "DSN=" & DSName & Chr(0) & "Database=" & DBPath & Chr(0))
         Return Result
     End Function
     Public Function ConfigureDsnLegacy(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean

@@ -45,7 +45,7 @@ Partial Public Class LoginForm
         f.Show()
     End Sub
     Public Function ParseEmail() As Boolean
-        Dim str As String = txtUEMAIL.Text
+        Dim str As String = txtUEMAIL.Text.Trim
         Dim cnt As Integer = 0
         If str.Contains("@") = False Then
             Return False
@@ -85,7 +85,7 @@ Partial Public Class LoginForm
             uaaa.DirectoryServer = txtUID.Text.Trim
             uaaa.DirectoryUser = txtUEMAIL.Text.Trim
         End If
-        uaaa.DirectoryPassword = _passwordTextBox.Text.Trim
+        uaaa.DirectoryPassword = _passwordTextBox.Text
         If TXTCheck() = False Then
             Exit Sub
         End If
@@ -112,8 +112,10 @@ Partial Public Class LoginForm
         Catch ex As Exception
             If ex.Message.ToString = StringTable.pv Then
                 MessageBox.Show(StringTable.px, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Exit Sub
+            Else
+                MessageBox.Show(ex.Message, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
+            Exit Sub
         End Try
         Dim frmStart As Form = CType(AppState.CachedItems(0), Form)
         TryCast(frmStart, DirectoryForm).SelectModeCombo()

@@ -181,7 +181,7 @@ Public Class MainForm
                 If combo.Items.Count > 0 Then
                     combo.SelectedIndex = 0
                 End If
-                If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DbPassword.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
+                If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & If(dataSource.DbPassword, "").ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
                     ctl.Enabled = False
                 End If
             End If

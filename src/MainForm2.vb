@@ -350,7 +350,7 @@ Public Class MainForm2
                 If cbo1.Items.Count > 0 Then
                     cbo1.SelectedIndex = 0
                 End If
-                If c.Name.ToLower() = StringTable.ooname + gs.DbUserName.ToLower() OrElse c.Name.ToLower() = StringTable.uname + gs.DbPassword.ToLower() OrElse c.Name.ToLower() = StringTable.cname + gs.DsnName.ToLower() Then
+                If c.Name.ToLower() = StringTable.ooname + gs.DbUserName.ToLower() OrElse c.Name.ToLower() = StringTable.uname + If(gs.DbPassword, "").ToLower() OrElse c.Name.ToLower() = StringTable.cname + gs.DsnName.ToLower() Then
                     c.Enabled = False
                 End If
             End If

@@ -3,11 +3,11 @@ Imports Microsoft.Win32
 Public Class OdbcDsnInfo
 
     Public Sub New(ByVal dsnName As String, ByVal dsnDriverName As String, ByVal description As String, ByVal server As String, ByVal driver As String)
-        OdbcDsnInfo.DsnName = dsnName
-        OdbcDsnInfo.DriverName = dsnDriverName
-        OdbcDsnInfo.Description = description
-        OdbcDsnInfo.Server = server
-        OdbcDsnInfo.Driver = driver
+        Me.DsnName = dsnName
+        Me.DriverName = dsnDriverName
+        Me.Description = description
+        Me.Server = server
+        Me.Driver = driver
     End Sub
 
     ''' <summary>
@@ -77,11 +77,11 @@ Public Class OdbcDsnInfo
         Return GetDsnName()
     End Function
 
-    Public Shared DsnName As String = Nothing
-    Public Shared DriverName As String = Nothing
-    Public Shared Description As String = Nothing
-    Public Shared Server As String = Nothing
-    Public Shared Driver As String = Nothing
+    Public DsnName As String = Nothing
+    Public DriverName As String = Nothing
+    Public Description As String = Nothing
+    Public Server As String = Nothing
+    Public Driver As String = Nothing
     Public Shared DefaultSetting As String = StringTable.xo
 End Class
 
@@ -186,7 +186,7 @@ Public Class OdbcRegistry
         sourcesKey = OpenKeyPath(rootKey, StringTable.ᢘᙄ, False)
         If Not sourcesKey Is Nothing Then
 
-            driverName = sourcesKey.GetValue(dsnName).ToString
+            driverName = sourcesKey.GetValue(dsnName, String.Empty).ToString
             sourcesKey.Close()
 
         End If
@@ -288,8 +288,11 @@ Public Class OdbcRegistry
             ' Empty segments are skipped, so leading, trailing or doubled separators do not affect
             ' the result.
             If Not (segment.Equals(String.Empty)) Then
-                ' Each opened key replaces the current one, and writable applies to every segment.
+                ' Each opened key replaces the current one, which is closed unless it is baseKey,
+                ' and writable applies to every segment.
+                Dim parentKey As RegistryKey = currentKey
                 currentKey = currentKey.OpenSubKey(segment, writable)
+                If parentKey IsNot baseKey Then parentKey.Close()
                 If currentKey Is Nothing Then
                     Return Nothing
                 End If

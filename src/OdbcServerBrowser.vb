@@ -55,6 +55,10 @@ Public Class OdbcServerBrowser
     End Function
 
     <DllImport("odbc32.dll")> _
+    Private Shared Function SQLDisconnect(ByVal hDbc As IntPtr) As Short
+    End Function
+
+    <DllImport("odbc32.dll")> _
     Private Shared Function SQLFreeHandle(ByVal hType As Short, ByVal Handle As IntPtr) As Short
     End Function
 
@@ -146,9 +150,10 @@ Public Class OdbcServerBrowser
                 End If
 
                 ' NEED_DATA means the driver wants more attributes and has written the choices
-                ' into outString.
+                ' into outString. The second call gets room for the whole length the first reported.
                 If ADUSQL_NEED_DATA = SQLBrowseConnect(connHandlePtr, inString, inStringLength, outString, ADUMAX_CONNECTION_STRING, outStringRealLength) Then
-                    If SQLBrowseConnect(connHandlePtr, inString, inStringLength, outString, ADUMAX_CONNECTION_STRING, outStringRealLength) <> ADUSQL_NEED_DATA Then
+                    outString.Capacity = Math.Max(outString.Capacity, outStringRealLength + 1)
+                    If SQLBrowseConnect(connHandlePtr, inString, inStringLength, outString, CShort(outString.Capacity), outStringRealLength) <> ADUSQL_NEED_DATA Then
                         Throw New ApplicationException(StringTable.SQL_BROWSE_CONNECTION_FAILED)
                     End If
                 End If
@@ -159,7 +164,9 @@ Public Class OdbcServerBrowser
             ' error.
             Throw New ApplicationException(StringTable.SQL_GENERIC_SQL_ERROR)
         Finally
-            ' The connection handle is freed before the environment that owns it.
+            ' The browse is ended, then the connection handle is freed before the environment
+            ' that owns it.
+            If connHandlePtr <> IntPtr.Zero Then SQLDisconnect(connHandlePtr)
             FreeConnectionHandle(connHandlePtr, ADUSQL_HANDLE_DBC)
             FreeConnectionHandle(envHandlePtr, ADUSQL_HANDLE_ENV)
         End Try

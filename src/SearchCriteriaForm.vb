@@ -99,7 +99,7 @@ Partial Public Class SearchCriteriaForm
                 If t.Items.Count > 0 Then
                     t.SelectedIndex = 0
                 End If
-                If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + dataService.DbPassword.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.DsnName.ToLower() Then
+                If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + If(dataService.DbPassword, "").ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.DsnName.ToLower() Then
                     ctrl.Enabled = False
                 End If
             End If

@@ -31,10 +31,12 @@ Public Class DirectoryTests
         Next
     End Sub
 
-    <Test>
-    Public Sub DiscoverDomainReadsTheDomainOfTheSignedInDirectory()
+    ''' <summary>The second server gives the domain controller's account DC1 first.</summary>
+    <TestCase("ad.test")>
+    <TestCase("ad.test/OU=Domain Controllers,DC=ad,DC=test")>
+    Public Sub DiscoverDomainReadsTheDomainOfTheSignedInDirectory(ByVal server As String)
         Dim data As New DataSourceService
-        data.DirectoryServer = "ad.test"
+        data.DirectoryServer = server
         data.DirectoryUser = "jdoe@ad.test"
         data.DirectoryPassword = "Pa55word.2026"
         OdbcRegistry.PendingStatus = Nothing

@@ -77,6 +77,7 @@ Public Class OdbcTests
             Ui.Field(Of ComboBox)(main, "cboMode").SelectedIndex = mode
             Assert.That(Rows(main), Has.Member(Join(existing(mode), "|")).And.No.Member(Join(existing(mode Mod 3 + 1), "|")))
             Dim name = NewName(mode), renamed = NewName(mode), source = NewSource(mode), other = NewSource(mode)
+            Dim another = NewName(mode), moved = NewName(mode), third = NewSource(mode), fourth = NewSource(mode)
             Assert.That(Save(main, name, source), [Is].Empty)
             Assert.That(Rows(main), Has.Member(name & "|" & source))
             Choose(main, name, True)
@@ -85,6 +86,15 @@ Public Class OdbcTests
             Choose(main, renamed, True)
             Assert.That(Save(main, Nothing, other), [Is].Empty)
             Assert.That(Rows(main), Has.Member(renamed & "|" & other).And.No.Member(renamed & "|" & source))
+            ' The edit is over: a new source is added beside it; renaming and re-pointing at once
+            ' leaves one row.
+            Assert.That(Save(main, another, third), [Is].Empty)
+            Assert.That(Rows(main), Has.Member(renamed & "|" & other).And.Member(another & "|" & third))
+            Dim count = Rows(main).Count
+            Choose(main, another, True)
+            Assert.That(Save(main, moved, fourth), [Is].Empty)
+            Assert.That(Rows(main), Has.Member(moved & "|" & fourth).And.None.StartsWith(another & "|"))
+            Assert.That(Rows(main).Count, [Is].EqualTo(count))
             Choose(main, renamed)
             Assert.That(Ui.Run(Sub() Ui.Raise(main, "btnDelete_Click"), DialogResult.Yes), [Is].EqualTo({StringTable.ᥪᙅ}))
             Assert.That(Rows(main), Has.None.StartsWith(renamed & "|"))
@@ -244,6 +254,12 @@ Public Class OdbcTests
                     End Sub
         Try
             users.ForEach(Sub(u) write(u, "before the update"))
+            ' Signed in as a user who may not change others: the failures are logged, nobody is listed.
+            data.DirectoryUser = "jdoe@ad.test"
+            Ui.Run(Sub() Ui.Raise(run, "BtnRun_Click"))
+            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, logSize() > logBefore}, [Is].EqualTo({"", True}))
+            data.DirectoryUser = "Administrator@ad.test"
+            logBefore = logSize()
             Ui.Run(Sub() Ui.Raise(run, "BtnRun_Click"))
             Assert.That(ids.Split(","c).Select(Function(id) User(id).Properties(StringTable.OdbcSet03).Value), [Is].EqualTo(values.Split("|"c)))
             Assert.That(logSize(), [Is].EqualTo(logBefore), "error log")

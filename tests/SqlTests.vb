@@ -1,4 +1,5 @@
 Imports System.DirectoryServices
+Imports System.IO
 
 ''' <summary>
 ''' The SQL Server jobs against the stand-ins (stubs/sql, stubs/directory): server discovery, the
@@ -26,6 +27,17 @@ Public Class SqlTests
             Assert.That(Connect(main, "localhost", login.Item1, login.Item2), [Is].Empty, login.Item1)
             Assert.That(Ui.Field(Of ComboBox)(main, "cboDatabase").Items, [Is].EqualTo({StringTable.ᤀᙅ, "HR", "Payroll"}), login.Item1)
         Next
+        ' A server typed by hand with none discovered; a list longer than the first answer's buffer.
+        servers.Items.Clear()
+        Dim data = Path.Combine(TestContext.CurrentContext.TestDirectory, "../../../../.run/sql/data")
+        Dim many = Enumerable.Range(10, 25).Select(Function(i) "Archive" & i & "_" & New String("x"c, 40)).ToList()
+        Try
+            many.ForEach(Sub(n) File.WriteAllBytes(Path.Combine(data, n & ".db"), {}))
+            Assert.That(Connect(main, "localhost", Nothing, Nothing), [Is].Empty)
+            Assert.That(Ui.Field(Of ComboBox)(main, "cboDatabase").Items, Has.Member("HR").And.Member("Payroll").And.Member(many.Last()).And.Count.EqualTo(28))
+        Finally
+            many.ForEach(Sub(n) File.Delete(Path.Combine(data, n & ".db")))
+        End Try
         main.Hide()
     End Sub
 
@@ -100,6 +112,13 @@ Public Class SqlTests
             Ui.Raise(Ui.Opened(Of SearchCriteriaForm)(), "btnOk_Click")
             Ui.Raise(Ui.Opened(Of MainForm2)(), "BtnOk_Click")
             Dim run = Ui.Opened(Of DetailForm2)()
+            ' Signed in as a user who may change only himself: the others' failures are logged.
+            Dim log = DataSourceService.LogFilePath & StringTable.zk, logSize = Function() If(File.Exists(log), New FileInfo(log).Length, 0L)
+            Dim logBefore = logSize()
+            data.DirectoryUser = "jdoe@ad.test"
+            Ui.Raise(run, "BtnRun_Click")
+            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, logSize() > logBefore}, [Is].EqualTo({StringTable.SqlResultPrefix & "jdoe" & StringTable.SqlResultSuffix, True}))
+            data.DirectoryUser = "Administrator@ad.test"
             Ui.Raise(run, "BtnRun_Click")
             run.Hide()
 

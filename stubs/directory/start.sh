@@ -12,12 +12,11 @@ CONF=$S/etc/smb.conf
 PW='Pa55word.2026'
 mkdir -p "$RUN"
 
-# 1. Provision once. The host name holds no "DC": the controller's account may be the first a search
-# finds, and DiscoverDomain takes the domain from the first "DC" in that account's path on.
+# 1. Provision once.
 if [ ! -f "$S/private/sam.ldb" ]; then
   rm -rf "$S"
   samba-tool domain provision --targetdir="$S" --realm=AD.TEST --domain=AD --server-role=dc \
-    --dns-backend=NONE --host-name=srv1 --adminpass="$PW" --option="interfaces=lo" \
+    --dns-backend=NONE --host-name=dc1 --adminpass="$PW" --option="interfaces=lo" \
     --option="bind interfaces only=yes" --option="server services=ldap" >"$RUN/samba-provision.log" 2>&1
   sed -i -e '/^\s*log file = /d' -e "/^\[global\]/a\\
 \tldap server require strong auth = no\\
