@@ -225,8 +225,7 @@ Public Class OdbcTests
         OdbcRegistry.PendingName = dsn(0)
         OdbcRegistry.PendingValue = dsn(1)
         AppState.CachedItems.Add(New Form)
-        Dim log = DataSourceService.LogFilePath & StringTable.zk, logSize = Function() If(File.Exists(log), New FileInfo(log).Length, 0L)
-        Dim logBefore = logSize()
+        Dim logBefore = Ui.LogSize()
         Dim detail As New DetailForm With {.Visible = True}
         detail.ឬ()
         ' A folder's tables are listed as the folder gives its files: here, full paths.
@@ -257,12 +256,12 @@ Public Class OdbcTests
             ' Signed in as a user who may not change others: the failures are logged, nobody is listed.
             data.DirectoryUser = "jdoe@ad.test"
             Ui.Run(Sub() Ui.Raise(run, "BtnRun_Click"))
-            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, logSize() > logBefore}, [Is].EqualTo({"", True}))
+            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, Ui.LogSize() > logBefore}, [Is].EqualTo({"", True}))
             data.DirectoryUser = "Administrator@ad.test"
-            logBefore = logSize()
+            logBefore = Ui.LogSize()
             Ui.Run(Sub() Ui.Raise(run, "BtnRun_Click"))
             Assert.That(ids.Split(","c).Select(Function(id) User(id).Properties(StringTable.OdbcSet03).Value), [Is].EqualTo(values.Split("|"c)))
-            Assert.That(logSize(), [Is].EqualTo(logBefore), "error log")
+            Assert.That(Ui.LogSize(), [Is].EqualTo(logBefore), "error log")
         Finally
             For i = 0 To users.Count - 1
                 write(User(ids.Split(","c)(i)), before(i))

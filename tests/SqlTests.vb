@@ -113,11 +113,10 @@ Public Class SqlTests
             Ui.Raise(Ui.Opened(Of MainForm2)(), "BtnOk_Click")
             Dim run = Ui.Opened(Of DetailForm2)()
             ' Signed in as a user who may change only himself: the others' failures are logged.
-            Dim log = DataSourceService.LogFilePath & StringTable.zk, logSize = Function() If(File.Exists(log), New FileInfo(log).Length, 0L)
-            Dim logBefore = logSize()
+            Dim logBefore = Ui.LogSize()
             data.DirectoryUser = "jdoe@ad.test"
             Ui.Raise(run, "BtnRun_Click")
-            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, logSize() > logBefore}, [Is].EqualTo({StringTable.SqlResultPrefix & "jdoe" & StringTable.SqlResultSuffix, True}))
+            Assert.That({Ui.Field(Of TextBox)(run, "TxtResult").Text, Ui.LogSize() > logBefore}, [Is].EqualTo({StringTable.SqlResultPrefix & "jdoe" & StringTable.SqlResultSuffix, True}))
             data.DirectoryUser = "Administrator@ad.test"
             Ui.Raise(run, "BtnRun_Click")
             run.Hide()

@@ -95,6 +95,12 @@ Public Module Ui
         Return Application.OpenForms.OfType(Of T)().Last()
     End Function
 
+    ''' <summary>The length of the program's error log (0 while there is none).</summary>
+    Public Function LogSize() As Long
+        Dim log As String = DataSourceService.LogFilePath & StringTable.zk
+        Return If(IO.File.Exists(log), New IO.FileInfo(log).Length, 0L)
+    End Function
+
     ''' <summary>Clears the program's shared state before a test.</summary>
     Public Sub Reset(ByVal databaseIndex As Integer)
         AppState.CachedItems = New ArrayList
