@@ -18,7 +18,7 @@ Partial Class DetailForm
         Me.LblLogo = New System.Windows.Forms.Label()
         Me.KeyGroup = New System.Windows.Forms.GroupBox()
         Me.LblTable = New System.Windows.Forms.Label()
-        Me.ឪ = New System.Windows.Forms.ComboBox()
+        Me.CboTable = New System.Windows.Forms.ComboBox()
         Me.LblAttribute = New System.Windows.Forms.Label()
         Me.LblColumn = New System.Windows.Forms.Label()
         Me.LblKey1 = New System.Windows.Forms.Label()
@@ -74,13 +74,13 @@ Partial Class DetailForm
         Me.LblTable.Size = New System.Drawing.Size(80, 16)
         Me.LblTable.Text = "Table:"
         '
-        'ឪ
+        'CboTable
         '
-        Me.ឪ.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.ឪ.Location = New System.Drawing.Point(95, 21)
-        Me.ឪ.Name = "CboTable"
-        Me.ឪ.Size = New System.Drawing.Size(305, 21)
-        Me.ឪ.TabIndex = 0
+        Me.CboTable.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.CboTable.Location = New System.Drawing.Point(95, 21)
+        Me.CboTable.Name = "CboTable"
+        Me.CboTable.Size = New System.Drawing.Size(305, 21)
+        Me.CboTable.TabIndex = 0
         '
         'LblAttribute
         '
@@ -168,7 +168,7 @@ Partial Class DetailForm
         'KeyGroup
         '
         Me.KeyGroup.Controls.Add(Me.LblTable)
-        Me.KeyGroup.Controls.Add(Me.ឪ)
+        Me.KeyGroup.Controls.Add(Me.CboTable)
         Me.KeyGroup.Controls.Add(Me.LblAttribute)
         Me.KeyGroup.Controls.Add(Me.LblColumn)
         Me.KeyGroup.Controls.Add(Me.LblKey1)
@@ -215,7 +215,7 @@ Partial Class DetailForm
     Private LblLogo As System.Windows.Forms.Label
     Private KeyGroup As System.Windows.Forms.GroupBox
     Private LblTable As System.Windows.Forms.Label
-    Public WithEvents ឪ As System.Windows.Forms.ComboBox
+    Public WithEvents CboTable As System.Windows.Forms.ComboBox
     Private LblAttribute As System.Windows.Forms.Label
     Private LblColumn As System.Windows.Forms.Label
     Private LblKey1 As System.Windows.Forms.Label

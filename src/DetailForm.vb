@@ -20,19 +20,19 @@ Public Class DetailForm
     ''' Fills the table list of the chosen source. Index 0 is the placeholder, so no table is chosen
     ''' until the user picks one.
     ''' </summary>
-    Public Sub ឬ()
-        ឪ.Items.Clear()
-        ឪ.Items.AddRange(dataService.LoadDataSourceNames("select TABLE_NAME from INFORMATION_SCHEMA.TABLES where TABLE_TYPE = 'BASE TABLE'", DataSourceService.DatabaseIndex).ToArray())
-        If ឪ.Items.Count > 0 Then
-            ឪ.SelectedIndex = 0
+    Public Sub LoadTables()
+        CboTable.Items.Clear()
+        CboTable.Items.AddRange(dataService.LoadDataSourceNames("select TABLE_NAME from INFORMATION_SCHEMA.TABLES where TABLE_TYPE = 'BASE TABLE'", DataSourceService.DatabaseIndex).ToArray())
+        If CboTable.Items.Count > 0 Then
+            CboTable.SelectedIndex = 0
         End If
     End Sub
 
     Private Sub DetailForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AppState.PendingItems.Add(Me)
         ' A form shown by a caller that did not fill the list fills it here.
-        If ឪ.Items.Count = 0 Then
-            ឬ()
+        If CboTable.Items.Count = 0 Then
+            LoadTables()
         End If
     End Sub
 
@@ -40,10 +40,10 @@ Public Class DetailForm
     ''' A chosen table becomes the SearchBase the next forms read, and its columns fill the three
     ''' key-column lists, as MainForm2 reads them.
     ''' </summary>
-    Private Sub ឪ_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ឪ.SelectedIndexChanged
+    Private Sub CboTable_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboTable.SelectedIndexChanged
         Dim columns As New ArrayList
-        If ឪ.SelectedIndex > 0 Then
-            dataService.SearchBase = ឪ.Text
+        If CboTable.SelectedIndex > 0 Then
+            dataService.SearchBase = CboTable.Text
             Dim query As String = dataService.SearchBase
             If DataSourceService.DatabaseIndex = 0 Then
                 query = StringTable.SC2 + query.Replace("]", "]]") + "]"
@@ -60,9 +60,9 @@ Public Class DetailForm
     End Sub
 
     Private Sub BtnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNext.Click
-        If ឪ.SelectedIndex <= 0 Then
+        If CboTable.SelectedIndex <= 0 Then
             MessageBox.Show("Choose the table to read.", OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ឪ.Focus()
+            CboTable.Focus()
             Return
         End If
         If CboAttribute1.SelectedIndex < 0 OrElse CboColumn1.SelectedIndex <= 0 Then

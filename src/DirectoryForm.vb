@@ -356,9 +356,9 @@ Public Class DirectoryForm
                 ' one hidden below.
                 AppState.CachedItems.Add(Me)
                 newDetailForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
-                newDetailForm.ឬ()
+                newDetailForm.LoadTables()
                 newDetailForm.Visible = True
-                newDetailForm.ឪ.Select()
+                newDetailForm.CboTable.Select()
                 Dim firstForm As System.Windows.Forms.Form = CType(AppState.CachedItems(0), System.Windows.Forms.Form)
                 firstForm.Visible = False
             End If
@@ -381,8 +381,8 @@ Public Class DirectoryForm
                     AppState.CachedItems.Add(Me)
                     currentDetailForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
                     currentDetailForm.Visible = True
-                    currentDetailForm.ឪ.Focus()
-                    currentDetailForm.ឬ()
+                    currentDetailForm.CboTable.Focus()
+                    currentDetailForm.LoadTables()
                     Dim firstForm As System.Windows.Forms.Form = CType(AppState.CachedItems(0), System.Windows.Forms.Form)
                     firstForm.Visible = False
                 Else

@@ -42,7 +42,7 @@ Public Class FormsTests
         Ui.Pump()
         Dim messages = Ui.Run(Sub() Ui.Raise(detail, "BtnNext_Click"))
         Assert.That(messages, [Is].EqualTo({"Choose the table to read."}))
-        Pick(detail.ឪ, "users.ini")
+        Pick(detail.CboTable, "users.ini")
         Dim column1 = Ui.Field(Of ComboBox)(detail, "CboColumn1")
         messages = Ui.Run(Sub() Ui.Raise(detail, "BtnNext_Click"))
         Assert.That(messages, [Is].EqualTo({"Choose the first key's attribute and column."}))

@@ -206,7 +206,7 @@ Public Class OdbcTests
             Dim detail = Ui.Field(Of DetailForm)(list, "objMEX")
             Assert.That({OdbcRegistry.PendingName, OdbcRegistry.PendingValue}, [Is].EqualTo(dsn))
             Assert.That({detail.Visible, list.Visible}, [Is].EqualTo({True, False}))
-            Assert.That(detail.ឪ.Items.Cast(Of String)(), Has.Some.EndsWith("users.ini"))
+            Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("users.ini"))
         Next
     End Sub
 
@@ -227,11 +227,11 @@ Public Class OdbcTests
         AppState.CachedItems.Add(New Form)
         Dim logBefore = Ui.LogSize()
         Dim detail As New DetailForm With {.Visible = True}
-        detail.ឬ()
+        detail.LoadTables()
         ' A folder's tables are listed as the folder gives its files: here, full paths.
-        Dim names = detail.ឪ.Items.Cast(Of String)().Select(Function(t) Path.GetFileName(t)).ToList()
+        Dim names = detail.CboTable.Items.Cast(Of String)().Select(Function(t) Path.GetFileName(t)).ToList()
         Assert.That(names, [Is].SupersetOf(tables.Split("|"c)))
-        detail.ឪ.SelectedIndex = names.IndexOf(tables.Split("|"c)(0))
+        detail.CboTable.SelectedIndex = names.IndexOf(tables.Split("|"c)(0))
         Dim keyColumn = Ui.Field(Of ComboBox)(detail, "CboColumn1")
         Assert.That(keyColumn.Items, Has.Member(key).And.Member(column))
         keyColumn.SelectedItem = key

@@ -92,10 +92,10 @@ Public Class SqlTests
         AppState.CachedItems.Add(previous)
         Dim detail As New DetailForm
         Try
-            detail.ឬ()
+            detail.LoadTables()
             detail.Visible = True
-            Assert.That(detail.ឪ.Items, Has.Member("Users"))
-            detail.ឪ.SelectedItem = "Users"
+            Assert.That(detail.CboTable.Items, Has.Member("Users"))
+            detail.CboTable.SelectedItem = "Users"
             Dim columns = {StringTable.strNone, "EmployeeID", "FirstName", "LastName", "Department", "Title", "Phone", "Mail"}
             For Each name In {"CboColumn1", "CboColumn2", "CboColumn3"}
                 Assert.That(Ui.Field(Of ComboBox)(detail, name).Items, [Is].EqualTo(columns), name)
