@@ -23,9 +23,9 @@ Public Class DataSourceService
     ''' directory.
     ''' </summary>
     Public Shared LogFilePath As String
-    Private Shared _QueryText As String
-    Private Shared _DriverName As String
-    Private Shared _Schema As String
+    Private Shared _KeyColumn1 As String
+    Private Shared _KeyColumn2 As String
+    Private Shared _KeyColumn3 As String
     Private Shared _DomainPath As String
     Private Shared _ServerName As String
     Private Shared _DatabaseName As String
@@ -35,9 +35,9 @@ Public Class DataSourceService
     Private Shared _DirectoryUser As String
     Private Shared _DirectoryPassword As String
     Public Shared DiscoveredDomain As String
-    Private Shared _DbUserName As String
-    Private Shared _DbPassword As String
-    Private Shared _DsnName As String
+    Private Shared _KeyAttribute1 As String
+    Private Shared _KeyAttribute2 As String
+    Private Shared _KeyAttribute3 As String
     Private Shared _DomainUser As String
     Public Shared DatabaseIndex As Integer
 
@@ -111,63 +111,63 @@ Public Class DataSourceService
         End Set
     End Property
 
-    Property DbUserName() As String
+    Property KeyAttribute1() As String
         Get
-            Return _DbUserName
+            Return _KeyAttribute1
         End Get
 
         Set(ByVal Value As String)
-            _DbUserName = Value
+            _KeyAttribute1 = Value
         End Set
     End Property
 
-    Property DbPassword() As String
+    Property KeyAttribute2() As String
         Get
-            Return _DbPassword
+            Return _KeyAttribute2
         End Get
 
         Set(ByVal Value As String)
-            _DbPassword = Value
+            _KeyAttribute2 = Value
         End Set
     End Property
 
-    Property DsnName() As String
+    Property KeyAttribute3() As String
         Get
-            Return _DsnName
+            Return _KeyAttribute3
         End Get
 
         Set(ByVal Value As String)
-            _DsnName = Value
+            _KeyAttribute3 = Value
         End Set
     End Property
 
-    Property QueryText() As String
+    Property KeyColumn1() As String
         Get
-            Return _QueryText
+            Return _KeyColumn1
         End Get
 
         Set(ByVal Value As String)
-            _QueryText = Value
+            _KeyColumn1 = Value
         End Set
     End Property
 
-    Property DriverName() As String
+    Property KeyColumn2() As String
         Get
-            Return _DriverName
+            Return _KeyColumn2
         End Get
 
         Set(ByVal Value As String)
-            _DriverName = Value
+            _KeyColumn2 = Value
         End Set
     End Property
 
-    Property Schema() As String
+    Property KeyColumn3() As String
         Get
-            Return _Schema
+            Return _KeyColumn3
         End Get
 
         Set(ByVal Value As String)
-            _Schema = Value
+            _KeyColumn3 = Value
         End Set
     End Property
 

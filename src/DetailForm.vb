@@ -74,12 +74,12 @@ Public Class DetailForm
         ' stored as "", since the mapping forms call ToLower on these values.
         Dim secondUsed As Boolean = CboAttribute2.Text <> "" AndAlso CboColumn2.SelectedIndex > 0
         Dim thirdUsed As Boolean = CboAttribute3.Text <> "" AndAlso CboColumn3.SelectedIndex > 0
-        dataService.DbUserName = CboAttribute1.Text
-        dataService.QueryText = CboColumn1.Text
-        dataService.DbPassword = If(secondUsed, CboAttribute2.Text, "")
-        dataService.DriverName = If(secondUsed, CboColumn2.Text, "")
-        dataService.DsnName = If(thirdUsed, CboAttribute3.Text, "")
-        dataService.Schema = If(thirdUsed, CboColumn3.Text, "")
+        dataService.KeyAttribute1 = CboAttribute1.Text
+        dataService.KeyColumn1 = CboColumn1.Text
+        dataService.KeyAttribute2 = If(secondUsed, CboAttribute2.Text, "")
+        dataService.KeyColumn2 = If(secondUsed, CboColumn2.Text, "")
+        dataService.KeyAttribute3 = If(thirdUsed, CboAttribute3.Text, "")
+        dataService.KeyColumn3 = If(thirdUsed, CboColumn3.Text, "")
 
         Dim nextForm As New MainForm
         AppState.CachedItems.Add(Me)

@@ -15,7 +15,7 @@ Public Class DetailForm2
     Private Sub DetailForm2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AppState.PendingItems.Add(Me)
         LblSummary.Text = "Table: " & dataService.SearchBase & vbCrLf & _
-            "Keys: " & dataService.DbUserName & " = " & dataService.QueryText & "  " & dataService.DbPassword & " = " & dataService.DriverName & "  " & dataService.DsnName & " = " & dataService.Schema & vbCrLf & _
+            "Keys: " & dataService.KeyAttribute1 & " = " & dataService.KeyColumn1 & "  " & dataService.KeyAttribute2 & " = " & dataService.KeyColumn2 & "  " & dataService.KeyAttribute3 & " = " & dataService.KeyColumn3 & vbCrLf & _
             "Columns written: " & dataService.LdapFilter & vbCrLf & vbCrLf & _
             "Update writes these columns to every user the keys find in " & dataService.DirectoryServer & "."
     End Sub

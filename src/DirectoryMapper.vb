@@ -216,50 +216,50 @@ Public Class DirectoryMapper
             Dim sfilterTwo As String = ""
 
             ' Up to three key clauses are appended, one for each non-empty attribute name in
-            ' DbUserName, DbPassword and DsnName. Their values come from the columns named by
-            ' QueryText, DriverName and Schema respectively. An empty setting contributes no
-            ' clause.
-            If objDataSource.DbUserName <> "" Then
+            ' KeyAttribute1, KeyAttribute2 and KeyAttribute3. Their values come from the columns
+            ' named by KeyColumn1, KeyColumn2 and KeyColumn3 respectively. An empty setting
+            ' contributes no clause.
+            If objDataSource.KeyAttribute1 <> "" Then
                 sfilterOne = ""
                 ' For the designated match attribute, a directory value may be stored either bare
                 ' or followed by "@" and OdbcRegistry.PendingStatus, so the clause ORs both forms.
                 ' For example, a row value abc matches attr=abc@ plus PendingStatus, or attr=abc.
-                If objDataSource.DbUserName = StringTable.SqlMatchField1 Then
+                If objDataSource.KeyAttribute1 = StringTable.SqlMatchField1 Then
                     ' Row values are escaped before they go into the filter. The attribute names
                     ' taken from the settings are inserted as they are.
-                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString)
+                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString)
                     sfilterOne = sfilterOne + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.SqlOrOpen1 + objDataSource.DbUserName + "=" + sfilterOne + StringTable.SqlOrMiddle1 + objDataSource.DbUserName + "=" + EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString()) + StringTable.SqlOrClose1
+                    sFilter = sFilter + StringTable.SqlOrOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + StringTable.SqlOrMiddle1 + objDataSource.KeyAttribute1 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString()) + StringTable.SqlOrClose1
                 Else
-                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString())
+                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString())
                     ' Only this first clause carries the SqlAndOpen1 prefix; the later clauses
                     ' append bare parenthesised terms to it.
-                    sFilter = sFilter + StringTable.SqlAndOpen1 + objDataSource.DbUserName + "=" + sfilterOne + ")"
+                    sFilter = sFilter + StringTable.SqlAndOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + ")"
                 End If
             End If
 
-            If objDataSource.DbPassword <> "" Then
+            If objDataSource.KeyAttribute2 <> "" Then
                 sfilterTwo = ""
-                If objDataSource.DbPassword = StringTable.SqlMatchField2 Then
-                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString())
+                If objDataSource.KeyAttribute2 = StringTable.SqlMatchField2 Then
+                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
                     sfilterTwo = sfilterTwo + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.SqlOrOpen2 + objDataSource.DbPassword + "=" + sfilterTwo + StringTable.SqlOrMiddle2 + objDataSource.DbPassword + "=" + EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString()) + StringTable.SqlOrClose2
+                    sFilter = sFilter + StringTable.SqlOrOpen2 + objDataSource.KeyAttribute2 + "=" + sfilterTwo + StringTable.SqlOrMiddle2 + objDataSource.KeyAttribute2 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString()) + StringTable.SqlOrClose2
                 Else
-                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString())
-                    sFilter = sFilter + "(" + objDataSource.DbPassword + "=" + sfilterTwo + ")"
+                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
+                    sFilter = sFilter + "(" + objDataSource.KeyAttribute2 + "=" + sfilterTwo + ")"
                 End If
             End If
 
-            If objDataSource.DsnName <> "" Then
+            If objDataSource.KeyAttribute3 <> "" Then
                 Dim sfilterLast As String
                 sfilterLast = ""
-                If objDataSource.DsnName = StringTable.SqlMatchField3 Then
-                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.Schema).ToString())
+                If objDataSource.KeyAttribute3 = StringTable.SqlMatchField3 Then
+                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
                     sfilterLast = sfilterLast + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.SqlOrOpen3 + objDataSource.DsnName + "=" + sfilterLast + StringTable.SqlOrMiddle3 + objDataSource.DsnName + "=" + EscapeLdapFilterValue(dr(objDataSource.Schema).ToString()) + StringTable.SqlOrClose3
+                    sFilter = sFilter + StringTable.SqlOrOpen3 + objDataSource.KeyAttribute3 + "=" + sfilterLast + StringTable.SqlOrMiddle3 + objDataSource.KeyAttribute3 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString()) + StringTable.SqlOrClose3
                 Else
-                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.Schema).ToString())
-                    sFilter = sFilter + "(" + objDataSource.DsnName + "=" + sfilterLast + ")"
+                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
+                    sFilter = sFilter + "(" + objDataSource.KeyAttribute3 + "=" + sfilterLast + ")"
                 End If
             End If
 
@@ -765,45 +765,45 @@ Public Class DirectoryMapper
 
             ' Builds the same up-to-three-clause filter as the SQL routine, using the Odbc
             ' string-table entries.
-            If objDataSource.DbUserName <> "" Then
+            If objDataSource.KeyAttribute1 <> "" Then
                 sfilterOne = ""
                 ' The designated match attribute is searched both bare and followed by "@" and
                 ' OdbcRegistry.PendingStatus.
-                If objDataSource.DbUserName = StringTable.OdbcMatchField1 Then
+                If objDataSource.KeyAttribute1 = StringTable.OdbcMatchField1 Then
                     ' Row values are escaped before they enter the filter; attribute names from
                     ' the settings are not.
-                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString)
+                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString)
                     sfilterOne = sfilterOne + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.OdbcOrOpen1 + objDataSource.DbUserName + "=" + sfilterOne + StringTable.OdbcOrMiddle1 + objDataSource.DbUserName + "=" + EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString()) + StringTable.OdbcOrClose1
+                    sFilter = sFilter + StringTable.OdbcOrOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + StringTable.OdbcOrMiddle1 + objDataSource.KeyAttribute1 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString()) + StringTable.OdbcOrClose1
                 Else
-                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.QueryText).ToString())
+                    sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString())
                     ' Only this first clause carries the OdbcAndOpen1 prefix.
-                    sFilter = sFilter + StringTable.OdbcAndOpen1 + objDataSource.DbUserName + "=" + sfilterOne + ")"
+                    sFilter = sFilter + StringTable.OdbcAndOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + ")"
                 End If
             End If
 
-            If objDataSource.DbPassword <> "" Then
+            If objDataSource.KeyAttribute2 <> "" Then
                 sfilterTwo = ""
-                If objDataSource.DbPassword = StringTable.OdbcMatchField2 Then
-                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString())
+                If objDataSource.KeyAttribute2 = StringTable.OdbcMatchField2 Then
+                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
                     sfilterTwo = sfilterTwo + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.OdbcOrOpen2 + objDataSource.DbPassword + "=" + sfilterTwo + StringTable.OdbcOrMiddle2 + objDataSource.DbPassword + "=" + EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString()) + StringTable.OdbcOrClose2
+                    sFilter = sFilter + StringTable.OdbcOrOpen2 + objDataSource.KeyAttribute2 + "=" + sfilterTwo + StringTable.OdbcOrMiddle2 + objDataSource.KeyAttribute2 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString()) + StringTable.OdbcOrClose2
                 Else
-                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.DriverName).ToString())
-                    sFilter = sFilter + "(" + objDataSource.DbPassword + "=" + sfilterTwo + ")"
+                    sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
+                    sFilter = sFilter + "(" + objDataSource.KeyAttribute2 + "=" + sfilterTwo + ")"
                 End If
             End If
 
-            If objDataSource.DsnName <> "" Then
+            If objDataSource.KeyAttribute3 <> "" Then
                 Dim sfilterLast As String
                 sfilterLast = ""
-                If objDataSource.DsnName = StringTable.OdbcMatchField3 Then
-                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.Schema).ToString())
+                If objDataSource.KeyAttribute3 = StringTable.OdbcMatchField3 Then
+                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
                     sfilterLast = sfilterLast + "@" + OdbcRegistry.PendingStatus
-                    sFilter = sFilter + StringTable.OdbcOrOpen3 + objDataSource.DsnName + "=" + sfilterLast + StringTable.OdbcOrMiddle3 + objDataSource.DsnName + "=" + EscapeLdapFilterValue(dr(objDataSource.Schema).ToString()) + StringTable.OdbcOrClose3
+                    sFilter = sFilter + StringTable.OdbcOrOpen3 + objDataSource.KeyAttribute3 + "=" + sfilterLast + StringTable.OdbcOrMiddle3 + objDataSource.KeyAttribute3 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString()) + StringTable.OdbcOrClose3
                 Else
-                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.Schema).ToString())
-                    sFilter = sFilter + "(" + objDataSource.DsnName + "=" + sfilterLast + ")"
+                    sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
+                    sFilter = sFilter + "(" + objDataSource.KeyAttribute3 + "=" + sfilterLast + ")"
                 End If
             End If
 

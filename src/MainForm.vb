@@ -73,12 +73,11 @@ Public Class MainForm
         AppState.PendingItems.Add(Me)
         dataSource = New DataSourceService
 
-        Dim userName As String = dataSource.DbUserName
-        Dim password As String = dataSource.DbPassword
-        ' A missing password becomes "" so the ToLower call in the name check cannot throw on
-        ' Nothing.
-        If password Is Nothing Then
-            password = ""
+        Dim attribute2 As String = dataSource.KeyAttribute2
+        ' A missing second key attribute becomes "" so the ToLower call in the name check cannot
+        ' throw on Nothing.
+        If attribute2 Is Nothing Then
+            attribute2 = ""
         End If
         Dim values As System.Collections.ArrayList
         Dim ctl As System.Windows.Forms.Control
@@ -113,9 +112,9 @@ Public Class MainForm
                         If combo.Items.Count > 0 Then
                             combo.SelectedIndex = 0
                         End If
-                        ' Combos named "cbo" plus the database user, password or DSN name are
-                        ' disabled so those columns cannot be mapped.
-                        If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & password.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
+                        ' Combos named "cbo" plus a key attribute are disabled, so the attributes
+                        ' that find the user cannot be mapped.
+                        If ctl.Name.ToLower = "cbo" & dataSource.KeyAttribute1.ToLower OrElse ctl.Name.ToLower = "cbo" & attribute2.ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.KeyAttribute3.ToLower Then
                             ctl.Enabled = False
                         End If
                     End If
@@ -181,7 +180,7 @@ Public Class MainForm
                 If combo.Items.Count > 0 Then
                     combo.SelectedIndex = 0
                 End If
-                If ctl.Name.ToLower = "cbo" & dataSource.DbUserName.ToLower OrElse ctl.Name.ToLower = "cbo" & If(dataSource.DbPassword, "").ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.DsnName.ToLower Then
+                If ctl.Name.ToLower = "cbo" & dataSource.KeyAttribute1.ToLower OrElse ctl.Name.ToLower = "cbo" & If(dataSource.KeyAttribute2, "").ToLower OrElse ctl.Name.ToLower = "cbo" & dataSource.KeyAttribute3.ToLower Then
                     ctl.Enabled = False
                 End If
             End If

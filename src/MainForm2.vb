@@ -173,12 +173,11 @@ Public Class MainForm2
         AppState.PendingItems.Add(Me)
 
         gs = New DataSourceService
-        Dim un As String = gs.DbUserName
-        Dim um As String = gs.DbPassword
-        ' Stands in an empty string when the password is Nothing, so the ToLower call below does
-        ' not throw.
-        If um Is Nothing Then
-            um = ""
+        Dim attribute2 As String = gs.KeyAttribute2
+        ' Stands in an empty string when the second key attribute is Nothing, so the ToLower call
+        ' below does not throw.
+        If attribute2 Is Nothing Then
+            attribute2 = ""
         End If
         Try
             If DataSourceService.DatabaseIndex = 0 Then
@@ -211,9 +210,9 @@ Public Class MainForm2
                         If cbo.Items.Count > 0 Then
                             cbo.SelectedIndex = 0
                         End If
-                        ' Combos whose name is a prefix plus the configured user name, password or
-                        ' DSN name are disabled.
-                        If c.Name.ToLower() = StringTable.ComN + gs.DbUserName.ToLower() OrElse c.Name.ToLower() = StringTable.ComL + um.ToLower() OrElse c.Name.ToLower() = StringTable.ComT + gs.DsnName.ToLower() Then
+                        ' Combos whose name is a prefix plus one of the key attributes are
+                        ' disabled.
+                        If c.Name.ToLower() = StringTable.ComN + gs.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.ComL + attribute2.ToLower() OrElse c.Name.ToLower() = StringTable.ComT + gs.KeyAttribute3.ToLower() Then
                             c.Enabled = False
                         End If
                     End If
@@ -350,7 +349,7 @@ Public Class MainForm2
                 If cbo1.Items.Count > 0 Then
                     cbo1.SelectedIndex = 0
                 End If
-                If c.Name.ToLower() = StringTable.ooname + gs.DbUserName.ToLower() OrElse c.Name.ToLower() = StringTable.uname + If(gs.DbPassword, "").ToLower() OrElse c.Name.ToLower() = StringTable.cname + gs.DsnName.ToLower() Then
+                If c.Name.ToLower() = StringTable.ooname + gs.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.uname + If(gs.KeyAttribute2, "").ToLower() OrElse c.Name.ToLower() = StringTable.cname + gs.KeyAttribute3.ToLower() Then
                     c.Enabled = False
                 End If
             End If

@@ -13,11 +13,10 @@ Partial Public Class SearchCriteriaForm
         AppState.PendingItems.Add(Me)
 
         dataService = New DataSourceService
-        Dim userName As String = dataService.DbUserName
-        Dim password As String = dataService.DbPassword
-        ' A null password becomes empty so the ToLower comparison on the control names below
-        ' cannot throw.
-        If password Is Nothing Then password = ""
+        Dim attribute2 As String = dataService.KeyAttribute2
+        ' A null second key attribute becomes empty so the ToLower comparison on the control names
+        ' below cannot throw.
+        If attribute2 Is Nothing Then attribute2 = ""
 
         Try
             If DataSourceService.DatabaseIndex = 0 Then
@@ -46,10 +45,9 @@ Partial Public Class SearchCriteriaForm
                         If combo.Items.Count > 0 Then
                             combo.SelectedIndex = 0
                         End If
-                        ' A combo whose name matches one of these prefixes plus a connection value
-                        ' is disabled, so the user cannot change a filter tied to the current
-                        ' connection.
-                        If ctrl.Name.ToLower() = StringTable.AdNameControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.ServerControlPrefix + password.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnControlPrefix + dataService.DsnName.ToLower() Then
+                        ' A combo whose name matches one of these prefixes plus a key attribute is
+                        ' disabled, so the user cannot map an attribute that finds the user.
+                        If ctrl.Name.ToLower() = StringTable.AdNameControlPrefix + dataService.KeyAttribute1.ToLower() OrElse ctrl.Name.ToLower() = StringTable.ServerControlPrefix + attribute2.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnControlPrefix + dataService.KeyAttribute3.ToLower() Then
                             ctrl.Enabled = False
                         End If
 
@@ -85,8 +83,8 @@ Partial Public Class SearchCriteriaForm
     End Sub
 
     ''' <summary>
-    ''' Fills every combo in the group with the same list and disables those tied to the current
-    ''' connection.
+    ''' Fills every combo in the group with the same list and disables those tied to the key
+    ''' attributes.
     ''' </summary>
     Private Sub FillFilterCombos(ByVal items As ArrayList)
         Dim ctrl As Control
@@ -99,7 +97,7 @@ Partial Public Class SearchCriteriaForm
                 If t.Items.Count > 0 Then
                     t.SelectedIndex = 0
                 End If
-                If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.DbUserName.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + If(dataService.DbPassword, "").ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.DsnName.ToLower() Then
+                If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.KeyAttribute1.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + If(dataService.KeyAttribute2, "").ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.KeyAttribute3.ToLower() Then
                     ctrl.Enabled = False
                 End If
             End If

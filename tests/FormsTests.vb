@@ -52,7 +52,7 @@ Public Class FormsTests
         messages = Ui.Run(Sub() Ui.Raise(detail, "BtnNext_Click"))
         Assert.That(messages, [Is].Empty)
         Dim data As New DataSourceService
-        Assert.That({data.SearchBase, data.DbUserName, data.QueryText, data.DbPassword, data.DriverName, data.DsnName, data.Schema},
+        Assert.That({data.SearchBase, data.KeyAttribute1, data.KeyColumn1, data.KeyAttribute2, data.KeyColumn2, data.KeyAttribute3, data.KeyColumn3},
                     [Is].EqualTo({"users.ini", attribute1.Text, "EmployeeID", "", "", "", ""}))
         Assert.That(detail.Visible, [Is].False)
         Assert.That(AppState.CachedItems(AppState.CachedItems.Count - 1), [Is].SameAs(detail))

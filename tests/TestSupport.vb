@@ -109,8 +109,8 @@ Public Module Ui
         AppState.Label = ""
         DataSourceService.DatabaseIndex = databaseIndex
         Dim data As New DataSourceService
-        data.DbUserName = ""
-        data.DbPassword = ""
-        data.DsnName = ""
+        data.KeyAttribute1 = ""
+        data.KeyAttribute2 = ""
+        data.KeyAttribute3 = ""
     End Sub
 End Module
