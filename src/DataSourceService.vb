@@ -12,12 +12,11 @@ Public Class DataSourceService
     ''' _HostName and _SelectedTable belong to a single instance.
     ''' </summary>
     Private Shared _ConnectionString As String
-    Private Shared _ProviderName As String
     Private _LoginName As String
     Private _ServerAddress As String
     Private _HostName As String
     Private _SelectedTable As String
-    Private Shared _SearchBase As String
+    Private Shared _TableName As String
     ''' <summary>
     ''' When this is Nothing, only the log file name is used, so the file lands in the current
     ''' directory.
@@ -29,7 +28,7 @@ Public Class DataSourceService
     Private Shared _DomainPath As String
     Private Shared _ServerName As String
     Private Shared _DatabaseName As String
-    Private Shared _LdapFilter As String
+    Private Shared _MappedColumns As String
     Private Shared _IsAuthenticated As Boolean
     Private Shared _DirectoryServer As String
     Private Shared _DirectoryUser As String
@@ -38,36 +37,36 @@ Public Class DataSourceService
     Private Shared _KeyAttribute1 As String
     Private Shared _KeyAttribute2 As String
     Private Shared _KeyAttribute3 As String
-    Private Shared _DomainUser As String
+    Private Shared _MappingKeys As String
     Public Shared DatabaseIndex As Integer
 
-    Property SearchBase() As String
+    Property TableName() As String
         Get
-            Return _SearchBase
+            Return _TableName
         End Get
 
         Set(ByVal Value As String)
-            _SearchBase = Value
+            _TableName = Value
         End Set
     End Property
 
-    Property LdapFilter() As String
+    Property MappedColumns() As String
         Get
-            Return _LdapFilter
+            Return _MappedColumns
         End Get
 
         Set(ByVal Value As String)
-            _LdapFilter = Value
+            _MappedColumns = Value
         End Set
     End Property
 
-    Property DomainUser() As String
+    Property MappingKeys() As String
         Get
-            Return _DomainUser
+            Return _MappingKeys
         End Get
 
         Set(ByVal Value As String)
-            _DomainUser = Value
+            _MappingKeys = Value
         End Set
     End Property
 
@@ -168,16 +167,6 @@ Public Class DataSourceService
 
         Set(ByVal Value As String)
             _KeyColumn3 = Value
-        End Set
-    End Property
-
-    Property ProviderName() As String
-        Get
-            Return _ProviderName
-        End Get
-
-        Set(ByVal Value As String)
-            _ProviderName = Value
         End Set
     End Property
 

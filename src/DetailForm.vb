@@ -37,14 +37,14 @@ Public Class DetailForm
     End Sub
 
     ''' <summary>
-    ''' A chosen table becomes the SearchBase the next forms read, and its columns fill the three
+    ''' A chosen table becomes the TableName the next forms read, and its columns fill the three
     ''' key-column lists, as MainForm2 reads them.
     ''' </summary>
     Private Sub CboTable_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboTable.SelectedIndexChanged
         Dim columns As New ArrayList
         If CboTable.SelectedIndex > 0 Then
-            dataService.SearchBase = CboTable.Text
-            Dim query As String = dataService.SearchBase
+            dataService.TableName = CboTable.Text
+            Dim query As String = dataService.TableName
             If DataSourceService.DatabaseIndex = 0 Then
                 query = StringTable.SC2 + query.Replace("]", "]]") + "]"
             End If

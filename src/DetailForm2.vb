@@ -14,9 +14,9 @@ Public Class DetailForm2
 
     Private Sub DetailForm2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AppState.PendingItems.Add(Me)
-        LblSummary.Text = "Table: " & dataService.SearchBase & vbCrLf & _
+        LblSummary.Text = "Table: " & dataService.TableName & vbCrLf & _
             "Keys: " & dataService.KeyAttribute1 & " = " & dataService.KeyColumn1 & "  " & dataService.KeyAttribute2 & " = " & dataService.KeyColumn2 & "  " & dataService.KeyAttribute3 & " = " & dataService.KeyColumn3 & vbCrLf & _
-            "Columns written: " & dataService.LdapFilter & vbCrLf & vbCrLf & _
+            "Columns written: " & dataService.MappedColumns & vbCrLf & vbCrLf & _
             "Update writes these columns to every user the keys find in " & dataService.DirectoryServer & "."
     End Sub
 
@@ -28,7 +28,7 @@ Public Class DetailForm2
         Cursor.Current = Cursors.WaitCursor
         TxtResult.Clear()
         Dim mapper As New DirectoryMapper
-        Dim table As String = If(dataService.SearchBase, String.Empty).Replace("]", "]]") + "]"
+        Dim table As String = If(dataService.TableName, String.Empty).Replace("]", "]]") + "]"
         Try
             dataService.DiscoverDomain()
             If DataSourceService.DatabaseIndex = 0 Then

@@ -351,7 +351,7 @@ Public Class DirectoryForm
                     loginInfo.Domain = PasswordTextBox.Text.Trim()
                 End If
                 dataService.ConnectionString = connectionString
-                dataService.ProviderName = cboDatabase.SelectedItem.ToString()
+                dataService.DatabaseName = cboDatabase.SelectedItem.ToString()
                 ' Me is appended again, but item 0 is still the first loaded form, and that is the
                 ' one hidden below.
                 AppState.CachedItems.Add(Me)

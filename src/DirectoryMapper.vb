@@ -275,21 +275,21 @@ Public Class DirectoryMapper
                 If (Not sr Is Nothing) Then
 
                     Dim _DirectoryEntry As DirectoryEntry = sr.GetDirectoryEntry()
-                    ' DomainUser is a comma-separated list of mapping keys. Each entry is compared
-                    ' exactly, case-sensitively and without trimming, so in "a, b" the second
-                    ' entry is " b" and matches no case. Unknown keys are skipped, and a repeated
-                    ' key simply writes the same value again. If any case throws, the loop stops
-                    ' and the properties set by earlier keys are never committed.
-                    Dim attributesValueArr As String() = objDataSource.DomainUser.Split(",")
-                    Dim attributesNameArr As String() = objDataSource.LdapFilter.Split(",")
+                    ' MappingKeys is a comma-separated list of the picked combos' names. Each
+                    ' entry is compared exactly, case-sensitively and without trimming, so in
+                    ' "a, b" the second entry is " b" and matches no case. Unknown keys are skipped,
+                    ' and a repeated key simply writes the same value again. If any case throws,
+                    ' the loop stops and the properties set by earlier keys are never committed.
+                    Dim mappingKeys As String() = objDataSource.MappingKeys.Split(",")
+                    Dim mappedColumns As String() = objDataSource.MappedColumns.Split(",")
                     ' A fresh instance still sees the column names stored through
                     ' SetCmbSelecteItem, because they live in Shared fields.
                     Dim C_Origin As New DirectoryMapper
 
                     Dim iCount As Integer = 0
                     iCount = 0
-                    For iCount = 0 To attributesValueArr.Length - 1
-                        Select Case attributesValueArr(iCount).ToString()
+                    For iCount = 0 To mappingKeys.Length - 1
+                        Select Case mappingKeys(iCount).ToString()
                             Case StringTable.SqlKey00
                                 ' ToString turns DBNull into an empty string, so a NULL column and
                                 ' a blank or whitespace-only one both clear the attribute instead
@@ -721,7 +721,7 @@ Public Class DirectoryMapper
                     _DirectoryEntry.CommitChanges()
                     _DirectoryEntry.Dispose()
                     _DirectoryEntry = Nothing
-                    attributesValueArr = Nothing
+                    mappingKeys = Nothing
 
                     ' Refreshed after every commit, so a later failure still returns the users
                     ' already saved.
@@ -821,16 +821,16 @@ Public Class DirectoryMapper
                     Dim _DirectoryEntry As DirectoryEntry = sr.GetDirectoryEntry()
                     ' Mapping keys are split on commas and compared exactly, without trimming.
                     ' Unknown keys are skipped.
-                    Dim attributesValueArr As String() = objDataSource.DomainUser.Split(",")
-                    Dim attributesNameArr As String() = objDataSource.LdapFilter.Split(",")
+                    Dim mappingKeys As String() = objDataSource.MappingKeys.Split(",")
+                    Dim mappedColumns As String() = objDataSource.MappedColumns.Split(",")
                     ' The fresh instance reads the shared column names set through
                     ' SetCmbSelecteItem.
                     Dim C_Origin As New DirectoryMapper
 
                     Dim iCount As Integer = 0
                     iCount = 0
-                    For iCount = 0 To attributesValueArr.Length - 1
-                        Select Case attributesValueArr(iCount).ToString()
+                    For iCount = 0 To mappingKeys.Length - 1
+                        Select Case mappingKeys(iCount).ToString()
                             Case StringTable.OdbcKey00
                                 ' DBNull becomes "", so NULL and blank columns both clear the
                                 ' attribute; other values are written trimmed.
@@ -1292,7 +1292,7 @@ Public Class DirectoryMapper
                     _DirectoryEntry.CommitChanges()
                     _DirectoryEntry.Dispose()
                     _DirectoryEntry = Nothing
-                    attributesValueArr = Nothing
+                    mappingKeys = Nothing
                     ' Refreshed after every commit, so a later failure still returns the users
                     ' already saved.
                     ResultText = strResult

@@ -83,21 +83,19 @@ Public Class MainForm
         Dim ctl As System.Windows.Forms.Control
         Dim combo As System.Windows.Forms.ComboBox
         Dim item As String
-        Dim searchBase3 As String
+        Dim table3 As String
         Dim results3 As System.Collections.ArrayList
-        Dim searchBase2 As String
+        Dim table2 As String
         Dim results2 As System.Collections.ArrayList
-        Dim searchBase1 As String
+        Dim table1 As String
         Dim results1 As System.Collections.ArrayList
         Try
             ' DatabaseIndex picks the source. With 0 the values come from a query string, and with
-            ' 1 to 3 they come from SearchBase.
+            ' 1 to 3 they come from TableName.
             If DataSourceService.DatabaseIndex = 0 Then
                 dataSource = New DataSourceService
                 Dim query As String
-                query = ""
-                query = "" & dataSource.ProviderName & ""
-                query = StringTable.SearchBaseQueryStart & dataSource.SearchBase & "]"
+                query = StringTable.SearchBaseQueryStart & dataSource.TableName & "]"
                 fetcher = New RecordFetcher
                 values = fetcher.FetchValues(query, DataSourceService.DatabaseIndex)
                 For Each ctl In CriteriaGroup.Controls
@@ -122,23 +120,23 @@ Public Class MainForm
             End If
             If DataSourceService.DatabaseIndex = 3 Then
                 dataSource = New DataSourceService
-                searchBase3 = dataSource.SearchBase
+                table3 = dataSource.TableName
                 fetcher = New RecordFetcher
-                results3 = fetcher.FetchValues(searchBase3, DataSourceService.DatabaseIndex)
+                results3 = fetcher.FetchValues(table3, DataSourceService.DatabaseIndex)
                 FillCombos(results3)
             End If
             If DataSourceService.DatabaseIndex = 2 Then
                 dataSource = New DataSourceService
-                searchBase2 = dataSource.SearchBase
+                table2 = dataSource.TableName
                 fetcher = New RecordFetcher
-                results2 = fetcher.FetchValues(searchBase2, DataSourceService.DatabaseIndex)
+                results2 = fetcher.FetchValues(table2, DataSourceService.DatabaseIndex)
                 FillCombos(results2)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
                 dataSource = New DataSourceService
-                searchBase1 = dataSource.SearchBase
+                table1 = dataSource.TableName
                 fetcher = New RecordFetcher
-                results1 = fetcher.FetchValues(searchBase1, DataSourceService.DatabaseIndex)
+                results1 = fetcher.FetchValues(table1, DataSourceService.DatabaseIndex)
                 FillCombos(results1)
             End If
         Catch ex As Exception

@@ -183,15 +183,14 @@ Public Class MainForm2
             If DataSourceService.DatabaseIndex = 0 Then
                 gs = New DataSourceService
 
-                Dim ss As String = ""
+                Dim query As String = ""
 
-                ss = StringTable.SC1 + gs.ProviderName + StringTable.SC3
-                ss = StringTable.SC2 + If(gs.SearchBase, String.Empty).Replace("]", "]]") + "]"
+                query = StringTable.SC2 + If(gs.TableName, String.Empty).Replace("]", "]]") + "]"
 
 
                 cls = New RecordFetcher()
 
-                Dim BindList As ArrayList = cls.FetchValues(ss, DataSourceService.DatabaseIndex)
+                Dim BindList As ArrayList = cls.FetchValues(query, DataSourceService.DatabaseIndex)
                 For Each c As Control In FilterGroup.Controls
                     ' Only the type name is lowercased, so the table value must already be
                     ' lowercase to match.
@@ -221,30 +220,30 @@ Public Class MainForm2
             If DataSourceService.DatabaseIndex = 3 Then
                 gs = New DataSourceService
 
-                Dim common As String = gs.SearchBase
+                Dim table As String = gs.TableName
 
                 cls = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(common, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
             If DataSourceService.DatabaseIndex = 2 Then
                 gs = New DataSourceService
 
-                Dim common As String = gs.SearchBase
+                Dim table As String = gs.TableName
 
                 cls = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(common, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
                 gs = New DataSourceService
 
-                Dim common As String = gs.SearchBase
+                Dim table As String = gs.TableName
                 cls = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(common, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
 
@@ -306,8 +305,8 @@ Public Class MainForm2
                 MessageBox.Show(StringTable.LowCr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
-            gs.DomainUser = (AppState.Message.TrimEnd(","c))
-            gs.LdapFilter = (AppState.Title.TrimEnd(","c))
+            gs.MappingKeys = (AppState.Message.TrimEnd(","c))
+            gs.MappedColumns = (AppState.Title.TrimEnd(","c))
 
 
             Dim fc As New DetailForm2

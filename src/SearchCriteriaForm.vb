@@ -21,12 +21,11 @@ Partial Public Class SearchCriteriaForm
         Try
             If DataSourceService.DatabaseIndex = 0 Then
                 dataService = New DataSourceService
-                Dim cb_Value As String = ""
-                cb_Value = StringTable.ProviderQueryStart + dataService.ProviderName + StringTable.ProviderQueryEnd
-                cb_Value = StringTable.SearchBaseQueryStart + dataService.SearchBase + "]"
+                Dim query As String = ""
+                query = StringTable.SearchBaseQueryStart + dataService.TableName + "]"
 
                 recordFetcher = New RecordFetcher
-                Dim values As ArrayList = recordFetcher.FetchValues(cb_Value, DataSourceService.DatabaseIndex)
+                Dim values As ArrayList = recordFetcher.FetchValues(query, DataSourceService.DatabaseIndex)
 
                 Dim ctrl As Control
 
@@ -56,25 +55,25 @@ Partial Public Class SearchCriteriaForm
             End If
             If DataSourceService.DatabaseIndex = 3 Then
                 dataService = New DataSourceService
-                Dim cmdString As String = dataService.SearchBase
+                Dim table As String = dataService.TableName
                 recordFetcher = New RecordFetcher
-                Dim empre As ArrayList = recordFetcher.FetchValues(cmdString, DataSourceService.DatabaseIndex)
-                Call FillFilterCombos(empre)
+                Dim columns As ArrayList = recordFetcher.FetchValues(table, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(columns)
 
             End If
             If DataSourceService.DatabaseIndex = 2 Then
                 dataService = New DataSourceService
-                Dim dept As String = dataService.SearchBase
+                Dim table As String = dataService.TableName
                 recordFetcher = New RecordFetcher
-                Dim empre As ArrayList = recordFetcher.FetchValues(dept, DataSourceService.DatabaseIndex)
-                Call FillFilterCombos(empre)
+                Dim columns As ArrayList = recordFetcher.FetchValues(table, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(columns)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
                 dataService = New DataSourceService
-                Dim commondn As String = dataService.SearchBase
+                Dim table As String = dataService.TableName
                 recordFetcher = New RecordFetcher
-                Dim empre As ArrayList = recordFetcher.FetchValues(commondn, DataSourceService.DatabaseIndex)
-                Call FillFilterCombos(empre)
+                Dim columns As ArrayList = recordFetcher.FetchValues(table, DataSourceService.DatabaseIndex)
+                Call FillFilterCombos(columns)
             End If
         Catch ex As Exception
             Dim logger As New ErrorLogger

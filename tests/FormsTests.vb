@@ -52,7 +52,7 @@ Public Class FormsTests
         messages = Ui.Run(Sub() Ui.Raise(detail, "BtnNext_Click"))
         Assert.That(messages, [Is].Empty)
         Dim data As New DataSourceService
-        Assert.That({data.SearchBase, data.KeyAttribute1, data.KeyColumn1, data.KeyAttribute2, data.KeyColumn2, data.KeyAttribute3, data.KeyColumn3},
+        Assert.That({data.TableName, data.KeyAttribute1, data.KeyColumn1, data.KeyAttribute2, data.KeyColumn2, data.KeyAttribute3, data.KeyColumn3},
                     [Is].EqualTo({"users.ini", attribute1.Text, "EmployeeID", "", "", "", ""}))
         Assert.That(detail.Visible, [Is].False)
         Assert.That(AppState.CachedItems(AppState.CachedItems.Count - 1), [Is].SameAs(detail))
@@ -88,8 +88,8 @@ Public Class FormsTests
         Assert.That(run.Visible, [Is].True)
 
         Dim data As New DataSourceService
-        Assert.That(data.DomainUser, [Is].EqualTo(first.Name & "," & second.Name & "," & third.Name))
-        Assert.That(data.LdapFilter, [Is].EqualTo("FirstName,Department,Phone"))
+        Assert.That(data.MappingKeys, [Is].EqualTo(first.Name & "," & second.Name & "," & third.Name))
+        Assert.That(data.MappedColumns, [Is].EqualTo("FirstName,Department,Phone"))
         For Each pair In {Tuple.Create(first.Name, "FirstName"), Tuple.Create(second.Name, "Department"), Tuple.Create(third.Name, "Phone")}
             Assert.That(ColumnFor(pair.Item1), [Is].EqualTo(pair.Item2), pair.Item1)
         Next

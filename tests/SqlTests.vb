@@ -82,7 +82,7 @@ Public Class SqlTests
         Ui.Reset(0)
         Dim data As New DataSourceService
         data.ConnectionString = "Data Source=localhost;Initial Catalog=HR;Integrated Security=SSPI;"
-        data.ProviderName = "HR"
+        data.DatabaseName = "HR"
         data.DirectoryServer = "ad.test"
         data.DirectoryUser = "Administrator@ad.test"
         data.DirectoryPassword = Password
