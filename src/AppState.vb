@@ -5,16 +5,16 @@
 Public Class AppState
     Public Shared Tokens As String()
     Public Shared ErrorCount As Integer
-    Public Shared Title As String
-    Public Shared Message As String
-    Public Shared Footer As String
-    Public Shared Header As String
-    Public Shared Prefix As String
-    Public Shared Suffix As String
-    Public Shared Separator As String
-    Public Shared Caption As String
-    Public Shared Label As String
-    Public Shared RowCount As Integer
+    Public Shared AllColumns As String
+    Public Shared AllKeys As String
+    Public Shared MainFormColumns As String
+    Public Shared MainFormKeys As String
+    Public Shared CriteriaColumns As String
+    Public Shared CriteriaKeys As String
+    Public Shared FilterColumns As String
+    Public Shared FilterKeys As String
+    Public Shared BracketedPicks As String
+    Public Shared PickCount As Integer
     Public Shared MaxRows As Integer = 20
     Public Shared CachedItems As ArrayList = Nothing
     Public Shared PendingItems As ArrayList = Nothing

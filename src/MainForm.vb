@@ -24,7 +24,7 @@ Public Class MainForm
             fieldName = ""
             selectedCount = 0
             Dim selectedValue As String
-            AppState.Label = ""
+            AppState.BracketedPicks = ""
             For Each Getctr As Control In CriteriaGroup.Controls
                 If Getctr.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
                     Dim combo As ComboBox = CType(Getctr, ComboBox)
@@ -37,18 +37,18 @@ Public Class MainForm
                         fieldValues = String.Concat(fieldValues, combo.SelectedItem, ",")
                         ' Each pick appends "[", the item and "].[". For example, picks A then B
                         ' give "[A].[[B].[".
-                        AppState.Label = String.Concat(AppState.Label, "[", combo.SelectedItem.ToString, "].[")
+                        AppState.BracketedPicks = String.Concat(AppState.BracketedPicks, "[", combo.SelectedItem.ToString, "].[")
                         selectedValue = combo.SelectedItem.ToString
                         mapper.SetCmbSelecteItem(fieldName, selectedValue)
                     End If
                 End If
             Next
-            AppState.RowCount = selectedCount
-            ' Header and Footer are stored before the trailing commas are trimmed, so they keep
-            ' them. For example, picks in displayName and title give a Header of
+            AppState.PickCount = selectedCount
+            ' MainFormKeys and MainFormColumns are stored before the trailing commas are trimmed,
+            ' so they keep them. For example, picks in displayName and title give MainFormKeys of
             ' "displayName,title,".
-            AppState.Header = fieldNames
-            AppState.Footer = fieldValues
+            AppState.MainFormKeys = fieldNames
+            AppState.MainFormColumns = fieldValues
             fieldNames = fieldNames.TrimEnd(","c)
             fieldValues = fieldValues.TrimEnd(","c)
             ' Pushes this form onto the shared stack so the next screen's cancel can pop back to

@@ -278,35 +278,35 @@ Public Class MainForm2
                         ' "ComboField1,ComboField2".
                         strCriteria += (CType(c, ComboBox)).Name + ","
                         strCriteriaName += (CType(c, ComboBox)).SelectedItem & ","
-                        ' AppState.Label is appended to on every click and is never reset here.
-                        AppState.Label &= "[" & (CType(c, ComboBox)).SelectedItem & StringTable.RS
+                        ' AppState.BracketedPicks is appended to on every click and is never reset here.
+                        AppState.BracketedPicks &= "[" & (CType(c, ComboBox)).SelectedItem & StringTable.RS
 
                         Dim cc As String = (CType(c, ComboBox)).SelectedItem.ToString()
                         mm.SetCmbSelecteItem(CriteriaFieldName, cc)
 
                         ' Only whether this is zero is checked below. Three picks add 1+2+3 = 6.
-                        AppState.RowCount += tot
+                        AppState.PickCount += tot
                     End If
                 End If
             Next
 
-            If AppState.RowCount = 0 Then
+            If AppState.PickCount = 0 Then
                 MessageBox.Show(StringTable.LowLevel, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
-            'WRITING CRITERIA PARAMETERS INTO INI FILES AND FIELDNAMES INTO INI FILE
-            AppState.Caption = strCriteria
-            AppState.Separator = strCriteriaName
+            ' The picks of all three mapping forms, in form order.
+            AppState.FilterKeys = strCriteria
+            AppState.FilterColumns = strCriteriaName
 
-            AppState.Message = AppState.Header + AppState.Suffix + AppState.Caption
-            AppState.Title = AppState.Footer + AppState.Prefix + AppState.Separator
+            AppState.AllKeys = AppState.MainFormKeys + AppState.CriteriaKeys + AppState.FilterKeys
+            AppState.AllColumns = AppState.MainFormColumns + AppState.CriteriaColumns + AppState.FilterColumns
 
-            If AppState.Title = "" Then
+            If AppState.AllColumns = "" Then
                 MessageBox.Show(StringTable.LowCr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
-            gs.MappingKeys = (AppState.Message.TrimEnd(","c))
-            gs.MappedColumns = (AppState.Title.TrimEnd(","c))
+            gs.MappingKeys = (AppState.AllKeys.TrimEnd(","c))
+            gs.MappedColumns = (AppState.AllColumns.TrimEnd(","c))
 
 
             Dim fc As New DetailForm2

@@ -123,17 +123,17 @@ Partial Public Class SearchCriteriaForm
                         ' pairs with the nth value, e.g. "a,b," with "x,y,".
                         mfilter += CType(ctrl, ComboBox).Name + ","
                         Fvalue &= CStr(CType(ctrl, ComboBox).SelectedItem) & ","
-                        AppState.Label &= "[" & CStr(CType(ctrl, ComboBox).SelectedItem) & StringTable.FilterValueClose
+                        AppState.BracketedPicks &= "[" & CStr(CType(ctrl, ComboBox).SelectedItem) & StringTable.FilterValueClose
 
                         Dim mrtnStr As String = CType(ctrl, ComboBox).SelectedItem.ToString()
                         directoryMapper.SetCmbSelecteItem(fcombo, mrtnStr)
                     End If
                 End If
             Next
-            AppState.RowCount += filterCount
+            AppState.PickCount += filterCount
             ' These keep the trailing comma because they are stored before the trim below.
-            AppState.Suffix = mfilter
-            AppState.Prefix = Fvalue
+            AppState.CriteriaKeys = mfilter
+            AppState.CriteriaColumns = Fvalue
 
             mfilter = mfilter.TrimEnd(","c)
             Fvalue = Fvalue.TrimEnd(","c)

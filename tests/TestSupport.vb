@@ -105,8 +105,8 @@ Public Module Ui
     Public Sub Reset(ByVal databaseIndex As Integer)
         AppState.CachedItems = New ArrayList
         AppState.PendingItems = New ArrayList
-        AppState.RowCount = 0
-        AppState.Label = ""
+        AppState.PickCount = 0
+        AppState.BracketedPicks = ""
         DataSourceService.DatabaseIndex = databaseIndex
         Dim data As New DataSourceService
         data.KeyAttribute1 = ""
