@@ -341,8 +341,8 @@ Public Class DataSourceService
 
 
             If dbindex = 2 Then
-                ' OdbcRegistry.PendingValue is read as the FoxPro source each time this runs.
-                Dim strConstr As String = "Driver=Microsoft Visual FoxPro Driver;SourceDB=" & OdbcRegistry.PendingValue
+                ' OdbcRegistry.SourcePath is read as the FoxPro source each time this runs.
+                Dim strConstr As String = "Driver=Microsoft Visual FoxPro Driver;SourceDB=" & OdbcRegistry.SourcePath
                 Using ODCcon As OdbcConnection = New OdbcConnection(strConstr)
                     ODCcon.Open()
                     Dim dtTables As New DataTable
@@ -362,8 +362,8 @@ Public Class DataSourceService
 
             If dbindex = 3 Then
 
-                ' OdbcRegistry.PendingValue is read as the Access file path each time this runs.
-                Dim strConstr As String = "Driver=Microsoft Access Driver (*.mdb);DBQ=" & OdbcRegistry.PendingValue
+                ' OdbcRegistry.SourcePath is read as the Access file path each time this runs.
+                Dim strConstr As String = "Driver=Microsoft Access Driver (*.mdb);DBQ=" & OdbcRegistry.SourcePath
                 Using MSAcon As OdbcConnection = New OdbcConnection(strConstr)
                     Using objOleCmd As New OdbcCommand
                         MSAcon.Open()
@@ -392,9 +392,9 @@ Public Class DataSourceService
             End If
 
             If dbindex = 1 Then
-                ' The folder comes from OdbcRegistry.PendingValue. If it is missing or Nothing,
+                ' The folder comes from OdbcRegistry.SourcePath. If it is missing or Nothing,
                 ' GetFiles throws and the list is returned empty.
-                Dim folderPath As String = OdbcRegistry.PendingValue
+                Dim folderPath As String = OdbcRegistry.SourcePath
                 Dim fileImages As String() = IO.Directory.GetFiles(folderPath, "*.ini")
                 ' A file the first search found (where names ignore case) is not taken twice.
                 Dim fileVideos As String() = IO.Directory.GetFiles(folderPath, "*.INI").Except(fileImages).ToArray()
@@ -554,7 +554,7 @@ Public Class DataSourceService
     ''' </summary>
     Public Sub DiscoverDomain()
         ' Only the first user found is read. If no user is found, DiscoveredDomain and
-        ' OdbcRegistry.PendingStatus keep their earlier values.
+        ' OdbcRegistry.DomainSuffix keep their earlier values.
         Dim strSchemeGroup As String
         Dim objAD As DataSourceService
         Dim strFilterDN As String
@@ -582,7 +582,7 @@ Public Class DataSourceService
                 ' and the error is logged.
                 Dim indx As Integer = strDN.IndexOf("DC=")
                 strFilterDN = strDN.Substring(indx).Replace("DC=", "").Replace(","c, "."c)
-                OdbcRegistry.PendingStatus = strFilterDN
+                OdbcRegistry.DomainSuffix = strFilterDN
                 deTemp.Dispose()
                 Exit For
             Next

@@ -43,7 +43,7 @@ Public Class DetailForm2
             Else
                 Dim connections() As String = {"", StringTable.csvCONStr, StringTable.excelCONStr, StringTable.accessCONStr}
                 Dim selects() As String = {"", StringTable.csvSOStr, StringTable.excelSOStr, StringTable.accessSOStr}
-                Using connection As New OdbcConnection(connections(DataSourceService.DatabaseIndex) + OdbcRegistry.PendingName), command As New OdbcCommand(selects(DataSourceService.DatabaseIndex) + table, connection)
+                Using connection As New OdbcConnection(connections(DataSourceService.DatabaseIndex) + OdbcRegistry.SourceName), command As New OdbcCommand(selects(DataSourceService.DatabaseIndex) + table, connection)
                     connection.Open()
                     Using reader As OdbcDataReader = command.ExecuteReader()
                         While reader.Read()

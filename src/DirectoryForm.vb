@@ -376,8 +376,8 @@ Public Class DirectoryForm
                 If lvwDataSources.SelectedItems.Count <> 0 Then
                     ' The selected row's name and its second column, the path, are handed over
                     ' through OdbcRegistry before the detail form is shown.
-                    OdbcRegistry.PendingName = lvwDataSources.SelectedItems(0).Text
-                    OdbcRegistry.PendingValue = lvwDataSources.SelectedItems(0).SubItems(1).Text
+                    OdbcRegistry.SourceName = lvwDataSources.SelectedItems(0).Text
+                    OdbcRegistry.SourcePath = lvwDataSources.SelectedItems(0).SubItems(1).Text
                     AppState.CachedItems.Add(Me)
                     currentDetailForm.Location = New System.Drawing.Point(Me.Location.X, Me.Location.Y)
                     currentDetailForm.Visible = True

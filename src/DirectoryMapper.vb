@@ -222,13 +222,13 @@ Public Class DirectoryMapper
             If objDataSource.KeyAttribute1 <> "" Then
                 sfilterOne = ""
                 ' For the designated match attribute, a directory value may be stored either bare
-                ' or followed by "@" and OdbcRegistry.PendingStatus, so the clause ORs both forms.
-                ' For example, a row value abc matches attr=abc@ plus PendingStatus, or attr=abc.
+                ' or followed by "@" and OdbcRegistry.DomainSuffix, so the clause ORs both forms.
+                ' For example, a row value abc matches attr=abc@ plus DomainSuffix, or attr=abc.
                 If objDataSource.KeyAttribute1 = StringTable.SqlMatchField1 Then
                     ' Row values are escaped before they go into the filter. The attribute names
                     ' taken from the settings are inserted as they are.
                     sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString)
-                    sfilterOne = sfilterOne + "@" + OdbcRegistry.PendingStatus
+                    sfilterOne = sfilterOne + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.SqlOrOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + StringTable.SqlOrMiddle1 + objDataSource.KeyAttribute1 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString()) + StringTable.SqlOrClose1
                 Else
                     sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString())
@@ -242,7 +242,7 @@ Public Class DirectoryMapper
                 sfilterTwo = ""
                 If objDataSource.KeyAttribute2 = StringTable.SqlMatchField2 Then
                     sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
-                    sfilterTwo = sfilterTwo + "@" + OdbcRegistry.PendingStatus
+                    sfilterTwo = sfilterTwo + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.SqlOrOpen2 + objDataSource.KeyAttribute2 + "=" + sfilterTwo + StringTable.SqlOrMiddle2 + objDataSource.KeyAttribute2 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString()) + StringTable.SqlOrClose2
                 Else
                     sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
@@ -255,7 +255,7 @@ Public Class DirectoryMapper
                 sfilterLast = ""
                 If objDataSource.KeyAttribute3 = StringTable.SqlMatchField3 Then
                     sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
-                    sfilterLast = sfilterLast + "@" + OdbcRegistry.PendingStatus
+                    sfilterLast = sfilterLast + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.SqlOrOpen3 + objDataSource.KeyAttribute3 + "=" + sfilterLast + StringTable.SqlOrMiddle3 + objDataSource.KeyAttribute3 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString()) + StringTable.SqlOrClose3
                 Else
                     sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
@@ -768,12 +768,12 @@ Public Class DirectoryMapper
             If objDataSource.KeyAttribute1 <> "" Then
                 sfilterOne = ""
                 ' The designated match attribute is searched both bare and followed by "@" and
-                ' OdbcRegistry.PendingStatus.
+                ' OdbcRegistry.DomainSuffix.
                 If objDataSource.KeyAttribute1 = StringTable.OdbcMatchField1 Then
                     ' Row values are escaped before they enter the filter; attribute names from
                     ' the settings are not.
                     sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString)
-                    sfilterOne = sfilterOne + "@" + OdbcRegistry.PendingStatus
+                    sfilterOne = sfilterOne + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.OdbcOrOpen1 + objDataSource.KeyAttribute1 + "=" + sfilterOne + StringTable.OdbcOrMiddle1 + objDataSource.KeyAttribute1 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString()) + StringTable.OdbcOrClose1
                 Else
                     sfilterOne = EscapeLdapFilterValue(dr(objDataSource.KeyColumn1).ToString())
@@ -786,7 +786,7 @@ Public Class DirectoryMapper
                 sfilterTwo = ""
                 If objDataSource.KeyAttribute2 = StringTable.OdbcMatchField2 Then
                     sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
-                    sfilterTwo = sfilterTwo + "@" + OdbcRegistry.PendingStatus
+                    sfilterTwo = sfilterTwo + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.OdbcOrOpen2 + objDataSource.KeyAttribute2 + "=" + sfilterTwo + StringTable.OdbcOrMiddle2 + objDataSource.KeyAttribute2 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString()) + StringTable.OdbcOrClose2
                 Else
                     sfilterTwo = EscapeLdapFilterValue(dr(objDataSource.KeyColumn2).ToString())
@@ -799,7 +799,7 @@ Public Class DirectoryMapper
                 sfilterLast = ""
                 If objDataSource.KeyAttribute3 = StringTable.OdbcMatchField3 Then
                     sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())
-                    sfilterLast = sfilterLast + "@" + OdbcRegistry.PendingStatus
+                    sfilterLast = sfilterLast + "@" + OdbcRegistry.DomainSuffix
                     sFilter = sFilter + StringTable.OdbcOrOpen3 + objDataSource.KeyAttribute3 + "=" + sfilterLast + StringTable.OdbcOrMiddle3 + objDataSource.KeyAttribute3 + "=" + EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString()) + StringTable.OdbcOrClose3
                 Else
                     sfilterLast = EscapeLdapFilterValue(dr(objDataSource.KeyColumn3).ToString())

@@ -97,7 +97,7 @@ Public Class RecordFetcher
                 End Using
             End If
             If index = 3 Then
-                Dim constring As String = StringTable.accessCONStr + OdbcRegistry.PendingName
+                Dim constring As String = StringTable.accessCONStr + OdbcRegistry.SourceName
                 Using conWorld As New OdbcConnection(constring)
                     Using cmdWorld As New OdbcCommand()
                         conWorld.Open()
@@ -112,7 +112,7 @@ Public Class RecordFetcher
                 End Using
             End If
             If index = 2 Then
-                Dim constring As String = StringTable.excelCONStr + OdbcRegistry.PendingName
+                Dim constring As String = StringTable.excelCONStr + OdbcRegistry.SourceName
                 Using conWorld As New OdbcConnection(constring)
                     Using cmdWorld As New OdbcCommand()
                         conWorld.Open()
@@ -125,7 +125,7 @@ Public Class RecordFetcher
                 End Using
             End If
             If index = 1 Then
-                Dim constring As String = StringTable.csvCONStr + OdbcRegistry.PendingName
+                Dim constring As String = StringTable.csvCONStr + OdbcRegistry.SourceName
                 Using conWorld As New OdbcConnection(constring)
                     Using cmdWorld As New OdbcCommand()
                         conWorld.Open()

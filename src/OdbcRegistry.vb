@@ -93,9 +93,9 @@ Public Class OdbcRegistry
     Private Const OdbcDriversPath As String = "SOFTWARE\ODBC\ODBCINST.INI\ODBC Drivers\"
     Public Shared DataSourceNames As System.Collections.ArrayList
     Public Shared DataSourceTable As DataTable
-    Public Shared PendingName As String
-    Public Shared PendingValue As String
-    Public Shared PendingStatus As String
+    Public Shared SourceName As String
+    Public Shared SourcePath As String
+    Public Shared DomainSuffix As String
     Public Shared TableInitialized As Boolean
 
     Private Sub New()

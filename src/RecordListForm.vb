@@ -123,10 +123,10 @@ Public Class RecordListForm
                     MessageBox.Show(StringTable.NoInfrSelected, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     BtnUpDateExchange.Focus()
                 Else
-                    ' PendingName and PendingValue are set before the detail window is shown, so
+                    ' SourceName and SourcePath are set before the detail window is shown, so
                     ' it can read the chosen entry.
-                    OdbcRegistry.PendingName = dgExchange.CurrentRow.Cells(0).Value.ToString
-                    OdbcRegistry.PendingValue = dgExchange.CurrentRow.Cells(1).Value.ToString()
+                    OdbcRegistry.SourceName = dgExchange.CurrentRow.Cells(0).Value.ToString
+                    OdbcRegistry.SourcePath = dgExchange.CurrentRow.Cells(1).Value.ToString()
 
                     ' Registers this form in CachedItems, where Cancel looks up its previous
                     ' window.

@@ -39,10 +39,10 @@ Public Class DirectoryTests
         data.DirectoryServer = server
         data.DirectoryUser = "jdoe@ad.test"
         data.DirectoryPassword = "Pa55word.2026"
-        OdbcRegistry.PendingStatus = Nothing
+        OdbcRegistry.DomainSuffix = Nothing
         DataSourceService.DiscoveredDomain = Nothing
         data.DiscoverDomain()
-        Assert.That(OdbcRegistry.PendingStatus, [Is].EqualTo("ad.test"))
+        Assert.That(OdbcRegistry.DomainSuffix, [Is].EqualTo("ad.test"))
         Assert.That(DataSourceService.DiscoveredDomain, Does.EndWith("@ad.test"))
     End Sub
 

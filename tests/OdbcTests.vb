@@ -199,12 +199,12 @@ Public Class OdbcTests
     Public Sub RecordListOkOrEnterHandsTheRowToADetailForm()
         Dim dsn = AddDsn(1)
         For Each enter In {False, True}
-            OdbcRegistry.PendingName = Nothing
+            OdbcRegistry.SourceName = Nothing
             Dim list = ShowList(1, dsn(0)).FindForm()
             If enter Then Ui.Raise(list, "dgvInfrastructure_KeyDown", New KeyEventArgs(Keys.Return)) Else Ui.Raise(list, "btnOK_Click")
             Ui.Pump()
             Dim detail = Ui.Field(Of DetailForm)(list, "objMEX")
-            Assert.That({OdbcRegistry.PendingName, OdbcRegistry.PendingValue}, [Is].EqualTo(dsn))
+            Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(dsn))
             Assert.That({detail.Visible, list.Visible}, [Is].EqualTo({True, False}))
             Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("users.ini"))
         Next
@@ -222,8 +222,8 @@ Public Class OdbcTests
         Ui.Reset(mode)
         Dim dsn = AddDsn(mode)
         Dim data As New DataSourceService With {.DirectoryServer = "ad.test", .DirectoryUser = "Administrator@ad.test", .DirectoryPassword = Password}
-        OdbcRegistry.PendingName = dsn(0)
-        OdbcRegistry.PendingValue = dsn(1)
+        OdbcRegistry.SourceName = dsn(0)
+        OdbcRegistry.SourcePath = dsn(1)
         AppState.CachedItems.Add(New Form)
         Dim logBefore = Ui.LogSize()
         Dim detail As New DetailForm With {.Visible = True}
