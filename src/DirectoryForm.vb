@@ -268,7 +268,6 @@ Public Class DirectoryForm
         LicenseControl.Reg.RegStart(StringTable.adk, 1)
 #Region "Save src & add new Account"
         Dim newDetailForm As New DetailForm()
-        Dim newForm As New DirectoryForm()
         If cboMode.SelectedIndex = -1 AndAlso cboMode.Text <> "" Then
             System.Windows.Forms.MessageBox.Show(StringTable.adm, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         End If
@@ -316,9 +315,9 @@ Public Class DirectoryForm
                 Dim connectionString As String
                 connectionString = ""
                 Dim loginInfo As New LoginForm()
-                loginInfo.FailedAttempts = cboDatabase.FindString(cboDatabase.Text)
-                cboDatabase.SelectedIndex = loginInfo.FailedAttempts
-                loginInfo.UserName = cboDatabase.Text
+                loginInfo.DatabaseIndex = cboDatabase.FindString(cboDatabase.Text)
+                cboDatabase.SelectedIndex = loginInfo.DatabaseIndex
+                loginInfo.DatabaseName = cboDatabase.Text
                 If cboServer.SelectedIndex > 0 Then
                     loginInfo.ServerAddress = cboServer.SelectedItem.ToString()
                 Else
@@ -343,12 +342,12 @@ Public Class DirectoryForm
                 ' name and password from the boxes are appended.
                 If rdoWindowsAuth.Checked Then
                     connectionString = connectionString & StringTable.ᥔᙅ
-                    loginInfo.Password = ";"
-                    loginInfo.Domain = ";"
+                    loginInfo.SqlUserName = ";"
+                    loginInfo.SqlPassword = ";"
                 Else
                     connectionString = connectionString & StringTable.ᥖᙅ & txtUserName.Text.Trim() & StringTable.aeh & PasswordTextBox.Text.Trim() & ";"
-                    loginInfo.Password = txtUserName.Text.Trim()
-                    loginInfo.Domain = PasswordTextBox.Text.Trim()
+                    loginInfo.SqlUserName = txtUserName.Text.Trim()
+                    loginInfo.SqlPassword = PasswordTextBox.Text.Trim()
                 End If
                 dataService.ConnectionString = connectionString
                 dataService.DatabaseName = cboDatabase.SelectedItem.ToString()

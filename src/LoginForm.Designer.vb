@@ -19,10 +19,10 @@ Partial Class LoginForm
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(LoginForm))
         Me.Label8 = New System.Windows.Forms.Label
         Me.Label9 = New System.Windows.Forms.Label
-        Me.txtUID = New System.Windows.Forms.TextBox
+        Me.txtDomain = New System.Windows.Forms.TextBox
         Me.btnHelp = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
-        Me.txtUEMAIL = New System.Windows.Forms.TextBox
+        Me.txtUser = New System.Windows.Forms.TextBox
         Me._passwordTextBox = New System.Windows.Forms.TextBox
         Me.Label10 = New System.Windows.Forms.Label
         Me.Label11 = New System.Windows.Forms.Label
@@ -51,14 +51,14 @@ Partial Class LoginForm
         Me.Label9.TabIndex = 1
         Me.Label9.Text = StringTable.ob
         '
-        'txtUID
+        'txtDomain
         '
-        Me.txtUID.AccessibleName = "1"
-        Me.txtUID.Location = New System.Drawing.Point(299, 184)
-        Me.txtUID.Name = StringTable.od
-        Me.txtUID.Size = New System.Drawing.Size(261, 20)
-        Me.txtUID.TabIndex = 6
-        AddHandler Me.txtUID.KeyDown, AddressOf Me.txtUID_KeyDown
+        Me.txtDomain.AccessibleName = "1"
+        Me.txtDomain.Location = New System.Drawing.Point(299, 184)
+        Me.txtDomain.Name = StringTable.od
+        Me.txtDomain.Size = New System.Drawing.Size(261, 20)
+        Me.txtDomain.TabIndex = 6
+        AddHandler Me.txtDomain.KeyDown, AddressOf Me.txtDomain_KeyDown
         '
         'btnHelp
         '
@@ -81,14 +81,14 @@ Partial Class LoginForm
         Me.btnCancel.UseVisualStyleBackColor = True
         AddHandler Me.btnCancel.Click, AddressOf Me.btncancel_Click_1
         '
-        'txtUEMAIL
+        'txtUser
         '
-        Me.txtUEMAIL.AccessibleName = "1"
-        Me.txtUEMAIL.Location = New System.Drawing.Point(299, 132)
-        Me.txtUEMAIL.Name = StringTable.oo
-        Me.txtUEMAIL.Size = New System.Drawing.Size(261, 20)
-        Me.txtUEMAIL.TabIndex = 2
-        AddHandler Me.txtUEMAIL.KeyUp, AddressOf Me.txtUEMAIL_KeyUp
+        Me.txtUser.AccessibleName = "1"
+        Me.txtUser.Location = New System.Drawing.Point(299, 132)
+        Me.txtUser.Name = StringTable.oo
+        Me.txtUser.Size = New System.Drawing.Size(261, 20)
+        Me.txtUser.TabIndex = 2
+        AddHandler Me.txtUser.KeyUp, AddressOf Me.txtUser_KeyUp
         '
         '_passwordTextBox
         '
@@ -97,7 +97,7 @@ Partial Class LoginForm
         Me._passwordTextBox.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me._passwordTextBox.Size = New System.Drawing.Size(261, 20)
         Me._passwordTextBox.TabIndex = 4
-        AddHandler Me._passwordTextBox.KeyDown, AddressOf Me.TextBox2_KeyDown
+        AddHandler Me._passwordTextBox.KeyDown, AddressOf Me.PasswordTextBox_KeyDown
         '
         'Label10
         '
@@ -146,10 +146,10 @@ Partial Class LoginForm
         Me.ClientSize = New System.Drawing.Size(605, 365)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Label9)
-        Me.Controls.Add(Me.txtUID)
+        Me.Controls.Add(Me.txtDomain)
         Me.Controls.Add(Me.btnHelp)
         Me.Controls.Add(Me.btnCancel)
-        Me.Controls.Add(Me.txtUEMAIL)
+        Me.Controls.Add(Me.txtUser)
         Me.Controls.Add(Me._passwordTextBox)
         Me.Controls.Add(Me.Label10)
         Me.Controls.Add(Me.Label11)
@@ -171,10 +171,10 @@ Partial Class LoginForm
     End Sub
     Private Label8 As System.Windows.Forms.Label
     Private Label9 As System.Windows.Forms.Label
-    Private txtUID As System.Windows.Forms.TextBox
+    Private txtDomain As System.Windows.Forms.TextBox
     Private btnHelp As System.Windows.Forms.Button
     Private btnCancel As System.Windows.Forms.Button
-    Private txtUEMAIL As System.Windows.Forms.TextBox
+    Private txtUser As System.Windows.Forms.TextBox
     Public _passwordTextBox As System.Windows.Forms.TextBox
     Private Label10 As System.Windows.Forms.Label
     Private Label11 As System.Windows.Forms.Label

@@ -1,14 +1,13 @@
 Partial Public Class LoginForm
-    Public FailedAttempts As Integer
-    Public UserName As String
-    Public Password As String
-    Public Domain As String
+    Public DatabaseIndex As Integer
+    Public DatabaseName As String
+    Public SqlUserName As String
+    Public SqlPassword As String
     Public ServerAddress As String
     Public Title As String = ""
     Public Subtitle As String = ""
-    Dim uaaa As New DataSourceService
-    Dim chkf As Boolean = True
-    Dim m As Boolean
+    Dim dataService As New DataSourceService
+    Dim exitOnClose As Boolean = True
     Public Sub New()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
@@ -21,41 +20,41 @@ Partial Public Class LoginForm
     ''' Requires a non-blank first box always, and a domain only when that box holds no "@". An
     ''' address carries its own domain.
     ''' </summary>
-    Private Function TXTCheck() As Boolean
+    Private Function CheckFields() As Boolean
 
-        If txtUEMAIL.Text.Trim = "" Then
+        If txtUser.Text.Trim = "" Then
             MessageBox.Show(StringTable.pq, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            txtUEMAIL.Focus()
+            txtUser.Focus()
             Return False
         End If
-        If txtUID.Text.Trim = "" Then
-            If IsEmail() Then
+        If txtDomain.Text.Trim = "" Then
+            If IsPlainUserName() Then
                 MessageBox.Show(StringTable.pr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                txtUID.Focus()
+                txtDomain.Focus()
                 Return False
             End If
         End If
         Return True
     End Function
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim count2 As Integer = AppState.CachedItems.Count - 1
-        Dim f As Form = CType(AppState.CachedItems(count2), Form)
-        AppState.CachedItems.RemoveAt(count2)
+        Dim lastIndex As Integer = AppState.CachedItems.Count - 1
+        Dim f As Form = CType(AppState.CachedItems(lastIndex), Form)
+        AppState.CachedItems.RemoveAt(lastIndex)
         Me.Close()
         f.Show()
     End Sub
     Public Function ParseEmail() As Boolean
-        Dim str As String = txtUEMAIL.Text.Trim
+        Dim str As String = txtUser.Text.Trim
         Dim cnt As Integer = 0
         If str.Contains("@") = False Then
             Return False
         End If
         For Each strTemp As String In str.Split(New [Char]() {"@"c})
             If cnt = 0 Then
-                uaaa.DirectoryUser = strTemp
+                dataService.DirectoryUser = strTemp
             End If
             cnt = cnt + 1
-            uaaa.DirectoryServer = strTemp
+            dataService.DirectoryServer = strTemp
         Next
         Return True
     End Function
@@ -63,9 +62,9 @@ Partial Public Class LoginForm
     ''' Returns True when the text has no "@", so a True result means a plain user name that needs a
     ''' domain.
     ''' </summary>
-    Private Function IsEmail() As Boolean
+    Private Function IsPlainUserName() As Boolean
         Dim temp As String
-        temp = txtUEMAIL.Text
+        temp = txtUser.Text
         Dim sta As Boolean = False
         If temp.Contains("@") = False Then
             sta = True
@@ -73,35 +72,31 @@ Partial Public Class LoginForm
         Return sta
     End Function
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim obj1 As New DetailForm
-        Dim objC As New DirectoryForm
-
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
-        ' The fields are filled before TXTCheck runs, so a failed check still leaves them set from
-        ' this attempt.
-        If txtUEMAIL.Text.Trim.Contains("@") Then
-            m = ParseEmail()
+        ' The fields are filled before CheckFields runs, so a failed check still leaves them set
+        ' from this attempt.
+        If txtUser.Text.Trim.Contains("@") Then
+            ParseEmail()
         Else
-            uaaa.DirectoryServer = txtUID.Text.Trim
-            uaaa.DirectoryUser = txtUEMAIL.Text.Trim
+            dataService.DirectoryServer = txtDomain.Text.Trim
+            dataService.DirectoryUser = txtUser.Text.Trim
         End If
-        uaaa.DirectoryPassword = _passwordTextBox.Text
-        If TXTCheck() = False Then
+        dataService.DirectoryPassword = _passwordTextBox.Text
+        If CheckFields() = False Then
             Exit Sub
         End If
-        Dim temp As Boolean
+        Dim valid As Boolean
         Dim f As Form
         Try
-            temp = True
-            temp = uaaa.ValidateDomainLogin(uaaa.DirectoryServer, uaaa.DirectoryUser.Trim(), uaaa.DirectoryPassword)
-            If temp = False Then
+            valid = dataService.ValidateDomainLogin(dataService.DirectoryServer, dataService.DirectoryUser.Trim(), dataService.DirectoryPassword)
+            If valid = False Then
                 MessageBox.Show(StringTable.pt, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
             AppState.CachedItems.Add(Me)
             ' Cleared before Close so login_FormClosed does not exit the application after a
             ' successful sign-in.
-            chkf = False
+            exitOnClose = False
             ' CachedItems(0) is taken to be the DirectoryForm, so it must be cached before this
             ' form opens.
             f = CType(AppState.CachedItems(0), Form)
@@ -121,23 +116,23 @@ Partial Public Class LoginForm
         TryCast(frmStart, DirectoryForm).SelectModeCombo()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
     End Sub
-    Private Sub txtUEMAIL_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtUser_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' The domain box is disabled while the first box holds an "@", since the domain then comes
         ' from the address.
-        If txtUEMAIL.Text.IndexOf("@"c) = -1 Then
-            txtUID.Enabled = True
+        If txtUser.Text.IndexOf("@"c) = -1 Then
+            txtDomain.Enabled = True
         Else
-            txtUID.Enabled = False
+            txtDomain.Enabled = False
         End If
     End Sub
 
-    Private Sub txtUID_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtDomain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             btnOk_Click(sender, e)
         End If
     End Sub
 
-    Private Sub TextBox2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub PasswordTextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Enter Then
             btnOk_Click(sender, e)
         End If
@@ -148,9 +143,9 @@ Partial Public Class LoginForm
 
     Private Sub login_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
         ' Only a close without a successful sign-in reaches here, and it ends the application.
-        If chkf = True Then
+        If exitOnClose = True Then
             System.Windows.Forms.Application.Exit()
-            chkf = False
+            exitOnClose = False
             Dim f As Form = CType(AppState.CachedItems(0), Form)
             f.Close()
         End If
@@ -163,8 +158,6 @@ Partial Public Class LoginForm
     End Sub
 
     Private Sub btnhelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim uu As String = StringTable.pz
-        Dim startinfo As String = uu
-        System.Diagnostics.Process.Start(StringTable.qb, startinfo)
+        System.Diagnostics.Process.Start(StringTable.qb, StringTable.pz)
     End Sub
 End Class

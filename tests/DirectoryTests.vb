@@ -22,8 +22,8 @@ Public Class DirectoryTests
                              Tuple.Create("jdoe", "", "Pa55word.2026", StringTable.pr),
                              Tuple.Create("jdoe@ad.test", "", "wrong", StringTable.pt)}
             Dim login As New LoginForm
-            Ui.Field(Of TextBox)(login, "txtUEMAIL").Text = attempt.Item1
-            Ui.Field(Of TextBox)(login, "txtUID").Text = attempt.Item2
+            Ui.Field(Of TextBox)(login, "txtUser").Text = attempt.Item1
+            Ui.Field(Of TextBox)(login, "txtDomain").Text = attempt.Item2
             Ui.Field(Of TextBox)(login, "_passwordTextBox").Text = attempt.Item3
             Dim messages = Ui.Run(Sub() Ui.Raise(login, "btnOk_Click"))
             Assert.That(messages, [Is].EqualTo({attempt.Item4}), attempt.Item1)

@@ -75,8 +75,8 @@ Public Module Ui
     Public Function SignIn(ByVal user As String, ByVal domain As String, Optional ByVal password As String = "Pa55word.2026") As DirectoryForm
         Dim main As New DirectoryForm
         Run(Sub() main.Show(), handler:=Sub(login)
-                                            Field(Of TextBox)(login, "txtUEMAIL").Text = user
-                                            Field(Of TextBox)(login, "txtUID").Text = domain
+                                            Field(Of TextBox)(login, "txtUser").Text = user
+                                            Field(Of TextBox)(login, "txtDomain").Text = domain
                                             Field(Of TextBox)(login, "_passwordTextBox").Text = password
                                             Raise(login, "btnOk_Click")
                                         End Sub, formType:=GetType(LoginForm))
