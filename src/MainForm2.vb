@@ -76,12 +76,12 @@ Public Class RecordFetcher
         Dim list As ArrayList = New ArrayList()
         Try
             If index = 0 Then
-                Dim gs As New DataSourceService()
+                Dim dataService As New DataSourceService()
 
-                Using da As New SqlClient.SqlConnection(gs.ConnectionString)
-                    Using dt As New SqlClient.SqlCommand(str, da)
-                        dt.Connection.Open()
-                        Dim dReader As SqlClient.SqlDataReader = dt.ExecuteReader()
+                Using connection As New SqlClient.SqlConnection(dataService.ConnectionString)
+                    Using command As New SqlClient.SqlCommand(str, connection)
+                        command.Connection.Open()
+                        Dim dReader As SqlClient.SqlDataReader = command.ExecuteReader()
                         ' NextResult moves past the first result set, so only rows from the second
                         ' result set of the batch fill the list.
                         dReader.NextResult()
@@ -106,7 +106,7 @@ Public Class RecordFetcher
                         cmdWorld.CommandText = StringTable.accessSOStr + If(str, String.Empty).Replace("]", "]]") + "]"
                         cmdWorld.Connection = conWorld
                         Dim corder As OdbcDataReader = cmdWorld.ExecuteReader()
-                        Load1(corder, list)
+                        LoadColumnNames(corder, list)
                         corder.Close()
                     End Using
                 End Using
@@ -119,7 +119,7 @@ Public Class RecordFetcher
                         cmdWorld.CommandText = StringTable.excelSOStr + If(str, String.Empty).Replace("]", "]]") + "]"
                         cmdWorld.Connection = conWorld
                         Dim corder As OdbcDataReader = cmdWorld.ExecuteReader()
-                        Load1(corder, list)
+                        LoadColumnNames(corder, list)
                         corder.Close()
                     End Using
                 End Using
@@ -132,14 +132,14 @@ Public Class RecordFetcher
                         cmdWorld.CommandText = StringTable.csvSOStr + If(str, String.Empty).Replace("]", "]]") + "]"
                         cmdWorld.Connection = conWorld
                         Dim corder As OdbcDataReader = cmdWorld.ExecuteReader()
-                        Load1(corder, list)
+                        LoadColumnNames(corder, list)
                         corder.Close()
                     End Using
                 End Using
             End If
         Catch ex As Exception
-            Dim cls1 As New ErrorLogger
-            cls1.AppendLogLine(DataSourceService.LogFilePath, ex.Message.ToString())
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(DataSourceService.LogFilePath, ex.Message.ToString())
         End Try
 
         Return list
@@ -148,7 +148,7 @@ Public Class RecordFetcher
     ''' Lists the reader's column names, not its rows. The placeholder goes first and blank names
     ''' are dropped.
     ''' </summary>
-    Private Sub Load1(ByVal reader As OdbcDataReader, ByVal list As ArrayList)
+    Private Sub LoadColumnNames(ByVal reader As OdbcDataReader, ByVal list As ArrayList)
         list.Clear()
         list.Add(StringTable.strNoneColumn)
         For i As Integer = 0 To reader.FieldCount - 1
@@ -161,9 +161,9 @@ Public Class RecordFetcher
     End Sub
 End Class
 Public Class MainForm2
-    Dim gs As DataSourceService
-    Dim mm As DirectoryMapper
-    Dim cls As RecordFetcher
+    Dim dataService As DataSourceService
+    Dim mapper As DirectoryMapper
+    Dim fetcher As RecordFetcher
 
     Public Sub New()
         InitializeComponent()
@@ -172,8 +172,8 @@ Public Class MainForm2
     Sub MainForm2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         AppState.PendingItems.Add(Me)
 
-        gs = New DataSourceService
-        Dim attribute2 As String = gs.KeyAttribute2
+        dataService = New DataSourceService
+        Dim attribute2 As String = dataService.KeyAttribute2
         ' Stands in an empty string when the second key attribute is Nothing, so the ToLower call
         ' below does not throw.
         If attribute2 Is Nothing Then
@@ -181,21 +181,21 @@ Public Class MainForm2
         End If
         Try
             If DataSourceService.DatabaseIndex = 0 Then
-                gs = New DataSourceService
+                dataService = New DataSourceService
 
                 Dim query As String = ""
 
-                query = StringTable.SC2 + If(gs.TableName, String.Empty).Replace("]", "]]") + "]"
+                query = StringTable.SC2 + If(dataService.TableName, String.Empty).Replace("]", "]]") + "]"
 
 
-                cls = New RecordFetcher()
+                fetcher = New RecordFetcher()
 
-                Dim BindList As ArrayList = cls.FetchValues(query, DataSourceService.DatabaseIndex)
+                Dim BindList As ArrayList = fetcher.FetchValues(query, DataSourceService.DatabaseIndex)
                 For Each c As Control In FilterGroup.Controls
                     ' Only the type name is lowercased, so the table value must already be
                     ' lowercase to match.
                     If (c.GetType().Name.ToString().ToLower() = StringTable.combo) Then
-                        cls = New RecordFetcher()
+                        fetcher = New RecordFetcher()
 
                         Dim cbo As ComboBox = CType(c, ComboBox)
                         ' Every combo in the group gets the same field list.
@@ -211,46 +211,46 @@ Public Class MainForm2
                         End If
                         ' Combos whose name is a prefix plus one of the key attributes are
                         ' disabled.
-                        If c.Name.ToLower() = StringTable.ComN + gs.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.ComL + attribute2.ToLower() OrElse c.Name.ToLower() = StringTable.ComT + gs.KeyAttribute3.ToLower() Then
+                        If c.Name.ToLower() = StringTable.ComN + dataService.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.ComL + attribute2.ToLower() OrElse c.Name.ToLower() = StringTable.ComT + dataService.KeyAttribute3.ToLower() Then
                             c.Enabled = False
                         End If
                     End If
                 Next
             End If
             If DataSourceService.DatabaseIndex = 3 Then
-                gs = New DataSourceService
+                dataService = New DataSourceService
 
-                Dim table As String = gs.TableName
+                Dim table As String = dataService.TableName
 
-                cls = New RecordFetcher()
+                fetcher = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = fetcher.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
             If DataSourceService.DatabaseIndex = 2 Then
-                gs = New DataSourceService
+                dataService = New DataSourceService
 
-                Dim table As String = gs.TableName
+                Dim table As String = dataService.TableName
 
-                cls = New RecordFetcher()
+                fetcher = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = fetcher.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
-                gs = New DataSourceService
+                dataService = New DataSourceService
 
-                Dim table As String = gs.TableName
-                cls = New RecordFetcher()
+                Dim table As String = dataService.TableName
+                fetcher = New RecordFetcher()
 
-                Dim bindList As ArrayList = cls.FetchValues(table, DataSourceService.DatabaseIndex)
+                Dim bindList As ArrayList = fetcher.FetchValues(table, DataSourceService.DatabaseIndex)
                 fillComboboxItems(bindList)
             End If
 
 
         Catch ex As Exception
-            Dim cls As New ErrorLogger
-            cls.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
 
         End Try
 
@@ -258,20 +258,20 @@ Public Class MainForm2
     Private Sub BtnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnOk.Click
         Cursor.Current = Cursors.WaitCursor
 
-        gs = New DataSourceService
+        dataService = New DataSourceService
 
-        mm = New DirectoryMapper()
+        mapper = New DirectoryMapper()
         Try
             Dim strCriteria As String = ""
             Dim strCriteriaName As String = ""
             Dim CriteriaFieldName As String = ""
-            Dim tot As Integer = 0
+            Dim pickCount As Integer = 0
 
             For Each c As Control In FilterGroup.Controls
                 If c.GetType().Name.ToLower() = StringTable.ComboType.ToLower() Then
                     ' Index 0 is the placeholder, so only real field picks count.
                     If (CType(c, ComboBox)).SelectedIndex > 0 Then
-                        tot += 1
+                        pickCount += 1
                         CriteriaFieldName = (CType(c, ComboBox)).Name
                         ' Both lists end with a comma, which TrimEnd strips later. For example,
                         ' two picks give "ComboField1,ComboField2," and then
@@ -281,11 +281,11 @@ Public Class MainForm2
                         ' AppState.BracketedPicks is appended to on every click and is never reset here.
                         AppState.BracketedPicks &= "[" & (CType(c, ComboBox)).SelectedItem & StringTable.RS
 
-                        Dim cc As String = (CType(c, ComboBox)).SelectedItem.ToString()
-                        mm.SetCmbSelecteItem(CriteriaFieldName, cc)
+                        Dim selectedValue As String = (CType(c, ComboBox)).SelectedItem.ToString()
+                        mapper.SetCmbSelecteItem(CriteriaFieldName, selectedValue)
 
                         ' Only whether this is zero is checked below. Three picks add 1+2+3 = 6.
-                        AppState.PickCount += tot
+                        AppState.PickCount += pickCount
                     End If
                 End If
             Next
@@ -305,21 +305,21 @@ Public Class MainForm2
                 MessageBox.Show(StringTable.LowCr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
-            gs.MappingKeys = (AppState.AllKeys.TrimEnd(","c))
-            gs.MappedColumns = (AppState.AllColumns.TrimEnd(","c))
+            dataService.MappingKeys = (AppState.AllKeys.TrimEnd(","c))
+            dataService.MappedColumns = (AppState.AllColumns.TrimEnd(","c))
 
 
-            Dim fc As New DetailForm2
+            Dim nextForm As New DetailForm2
             ' CachedItems works as a back stack. Cancel on the next step pops this form and shows
             ' it again.
             AppState.CachedItems.Add(Me)
-            fc.Location = New Point(Me.Location.X, Me.Location.Y)
-            fc.Show(Me)
+            nextForm.Location = New Point(Me.Location.X, Me.Location.Y)
+            nextForm.Show(Me)
             ' The form is hidden rather than closed because FormClosed ends the whole application.
             Me.Visible = False
         Catch ex As Exception
-            Dim cls As New ErrorLogger
-            cls.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
         End Try
 
         Cursor.Current = Cursors.Default
@@ -327,15 +327,15 @@ Public Class MainForm2
     Private Sub BtnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
         ' Requires CachedItems to hold the previous step. On an empty list the index is -1 and the
         ' lookup throws.
-        Dim values As Integer = AppState.CachedItems.Count - 1
-        Dim fm As Form = DirectCast(AppState.CachedItems(values), Form)
-        fm.Location = New Point(Me.Location.X, Me.Location.Y)
-        fm.Show()
-        AppState.CachedItems.RemoveAt(values)
+        Dim lastIndex As Integer = AppState.CachedItems.Count - 1
+        Dim previousForm As Form = DirectCast(AppState.CachedItems(lastIndex), Form)
+        previousForm.Location = New Point(Me.Location.X, Me.Location.Y)
+        previousForm.Show()
+        AppState.CachedItems.RemoveAt(lastIndex)
         Me.Visible = False
 
     End Sub
-    Private Sub Exit1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click
+    Private Sub BtnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click
         Application.Exit()
     End Sub
     Private Sub fillComboboxItems(ByVal bindList1 As ArrayList)
@@ -348,7 +348,7 @@ Public Class MainForm2
                 If cbo1.Items.Count > 0 Then
                     cbo1.SelectedIndex = 0
                 End If
-                If c.Name.ToLower() = StringTable.ooname + gs.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.uname + If(gs.KeyAttribute2, "").ToLower() OrElse c.Name.ToLower() = StringTable.cname + gs.KeyAttribute3.ToLower() Then
+                If c.Name.ToLower() = StringTable.ooname + dataService.KeyAttribute1.ToLower() OrElse c.Name.ToLower() = StringTable.uname + If(dataService.KeyAttribute2, "").ToLower() OrElse c.Name.ToLower() = StringTable.cname + dataService.KeyAttribute3.ToLower() Then
                     c.Enabled = False
                 End If
             End If
@@ -377,7 +377,7 @@ Public Class MainForm2
     ''' <summary>
     ''' Closing this form in any way ends the application.
     ''' </summary>
-    Private Sub Formclosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub MainForm2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Application.Exit()
     End Sub
 End Class
