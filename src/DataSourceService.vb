@@ -259,10 +259,10 @@ Public Class DataSourceService
     ''' <param name="Password">Active directory User password</param>
     Public Function ValidateDomainLogin(ByVal domainName As String, ByVal Username As String, ByVal Password As String) As Boolean
         ' The path is the StringTable prefix followed by domainName exactly as given.
-        Dim strUsrName As String = StringTable.ᢙᙃ & domainName
+        Dim ldapPath As String = StringTable.ᢙᙃ & domainName
         ' Creating the entry does not contact the directory. The credentials are first checked
         ' when FindOne below binds.
-        Dim dirEntry As DirectoryEntry = New DirectoryEntry(strUsrName, Username, Password)
+        Dim dirEntry As DirectoryEntry = New DirectoryEntry(ldapPath, Username, Password)
         If dirEntry Is Nothing Then
             dirEntry.Dispose()
             Return False
@@ -395,18 +395,18 @@ Public Class DataSourceService
                 ' The folder comes from OdbcRegistry.SourcePath. If it is missing or Nothing,
                 ' GetFiles throws and the list is returned empty.
                 Dim folderPath As String = OdbcRegistry.SourcePath
-                Dim fileImages As String() = IO.Directory.GetFiles(folderPath, "*.ini")
+                Dim lowerCaseFiles As String() = IO.Directory.GetFiles(folderPath, "*.ini")
                 ' A file the first search found (where names ignore case) is not taken twice.
-                Dim fileVideos As String() = IO.Directory.GetFiles(folderPath, "*.INI").Except(fileImages).ToArray()
+                Dim upperCaseFiles As String() = IO.Directory.GetFiles(folderPath, "*.INI").Except(lowerCaseFiles).ToArray()
                 ' The size given is the upper index, so 2 and 3 files give bound 4 and length 5.
                 ' With no files the bound is -1 and the array is empty.
-                Dim fileAll As String() = New String(fileImages.Length + fileVideos.Length - 1) {}
-                If fileImages.Length <> 0 Then
-                    Array.Copy(fileImages, fileAll, fileImages.Length)
+                Dim fileAll As String() = New String(lowerCaseFiles.Length + upperCaseFiles.Length - 1) {}
+                If lowerCaseFiles.Length <> 0 Then
+                    Array.Copy(lowerCaseFiles, fileAll, lowerCaseFiles.Length)
                 End If
-                If fileVideos.Length <> 0 Then
-                    ' The second set starts right after the first, at index fileImages.Length.
-                    Array.Copy(fileVideos, 0, fileAll, fileImages.Length, fileVideos.Length)
+                If upperCaseFiles.Length <> 0 Then
+                    ' The second set starts right after the first, at index lowerCaseFiles.Length.
+                    Array.Copy(upperCaseFiles, 0, fileAll, lowerCaseFiles.Length, upperCaseFiles.Length)
                 End If
                 arAry.Add("-Select-")
                 For Each sCont As String In fileAll
@@ -555,9 +555,9 @@ Public Class DataSourceService
     Public Sub DiscoverDomain()
         ' Only the first user found is read. If no user is found, DiscoveredDomain and
         ' OdbcRegistry.DomainSuffix keep their earlier values.
-        Dim strSchemeGroup As String
+        Dim ldapPath As String
         Dim objAD As DataSourceService
-        Dim strFilterDN As String
+        Dim domainSuffix As String
         Dim deSearchRoot As DirectoryEntry
         Dim found As SearchResultCollection = Nothing
         Try
@@ -565,8 +565,8 @@ Public Class DataSourceService
             ' This new instance sees the shared DirectoryServer, DirectoryUser and
             ' DirectoryPassword set earlier through any instance.
             objAD = New DataSourceService
-            strSchemeGroup = StringTable.ᝮᙄ & objAD.DirectoryServer
-            deSearchRoot = New DirectoryEntry(strSchemeGroup, objAD.DirectoryUser, objAD.DirectoryPassword)
+            ldapPath = StringTable.ᝮᙄ & objAD.DirectoryServer
+            deSearchRoot = New DirectoryEntry(ldapPath, objAD.DirectoryUser, objAD.DirectoryPassword)
             Dim dsSearcher As DirectorySearcher = New DirectorySearcher(deSearchRoot)
             dsSearcher.Filter = ("(&(objectClass=user))")
             found = dsSearcher.FindAll
@@ -581,8 +581,8 @@ Public Class DataSourceService
                 ' The first "DC=" in the path marks the start. If there is none, Substring throws
                 ' and the error is logged.
                 Dim indx As Integer = strDN.IndexOf("DC=")
-                strFilterDN = strDN.Substring(indx).Replace("DC=", "").Replace(","c, "."c)
-                OdbcRegistry.DomainSuffix = strFilterDN
+                domainSuffix = strDN.Substring(indx).Replace("DC=", "").Replace(","c, "."c)
+                OdbcRegistry.DomainSuffix = domainSuffix
                 deTemp.Dispose()
                 Exit For
             Next

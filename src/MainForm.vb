@@ -25,9 +25,9 @@ Public Class MainForm
             selectedCount = 0
             Dim selectedValue As String
             AppState.BracketedPicks = ""
-            For Each Getctr As Control In CriteriaGroup.Controls
-                If Getctr.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
-                    Dim combo As ComboBox = CType(Getctr, ComboBox)
+            For Each ctl As Control In CriteriaGroup.Controls
+                If ctl.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
+                    Dim combo As ComboBox = CType(ctl, ComboBox)
                     ' Index 0 counts as no choice, because the loader preselects the first item in
                     ' every combo.
                     If combo.SelectedIndex > 0 Then

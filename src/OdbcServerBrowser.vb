@@ -32,7 +32,7 @@ Public Class OdbcServerBrowser
     ''' True selects Windows login. Only BrowseConnection sets it, and later DiscoverServers calls
     ''' still read it.
     ''' </summary>
-    Private _IsLogin As Boolean
+    Private _IsTrustedLogin As Boolean
 
     Private strServer As String
 
@@ -107,15 +107,15 @@ Public Class OdbcServerBrowser
 
     ''' <summary>
     ''' An empty or unset user name and password both mean Windows login, since Nothing equals an
-    ''' empty string here. _IsLogin must be set before BrowseConnect reads it.
+    ''' empty string here. _IsTrustedLogin must be set before BrowseConnect reads it.
     ''' </summary>
     Public Function BrowseConnection() As String()
 
         If strLogin = "" AndAlso strPassword = "" Then
-            _IsLogin = True
+            _IsTrustedLogin = True
             Return BrowseConnect(StringTable.SQL_STR_DATABASE_TRUSTED_LOGIN & strServer & StringTable.SQL_STR_DATABASE_TRUSTED_CONNECTION)
         Else
-            _IsLogin = False
+            _IsTrustedLogin = False
             Return BrowseConnect(StringTable.SQL_STR_DATABASE_LOGIN & strServer & StringTable.SQL_STR_DATABASE_PWD_USR _
                 & strLogin & StringTable.SQL_STR_DATABASE_PWD_PW & strPassword)
         End If
@@ -145,7 +145,7 @@ Public Class OdbcServerBrowser
                 SQLSetEnvAttr(envHandlePtr, ADUSQL_ATTR_ODBC_VERSION, New IntPtr(ADUSQL_OV_ODBC3), 0) = 0 AndAlso
                 SQLAllocHandle(ADUSQL_HANDLE_DBC, envHandlePtr, connHandlePtr) = 0 Then
 
-                If _IsLogin Then
+                If _IsTrustedLogin Then
                     SQLSetConnectOption(connHandlePtr, ADUSQL_CP_UTF16, ADUSQL_CP_ONE_PER_DRIVER)
                 End If
 

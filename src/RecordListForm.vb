@@ -1,11 +1,11 @@
 Public Class RecordListForm
-    Private PCls As DsnConfigurator
+    Private dsnSetup As DsnConfigurator
     ''' <summary>
     ''' Stays True unless OK or Cancel hands off to another window, so any other close, such as the
     ''' title-bar X, ends the whole application in Exchange_Closed.
     ''' </summary>
-    Private chk As Boolean = True
-    Dim objMEX As New DetailForm
+    Private exitOnClose As Boolean = True
+    Dim detailForm As New DetailForm
 
     Public Sub New()
         InitializeComponent()
@@ -23,24 +23,24 @@ Public Class RecordListForm
             End If
             AppState.PendingItems.Add(Me)
         Catch ex As Exception
-            Dim _Log As New ErrorLogger
-            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
         End Try
 
     End Sub
 
     Private Sub BtnAddExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAddExchange.Click
-        PCls = New DsnConfigurator()
+        dsnSetup = New DsnConfigurator()
         ' Only DatabaseIndex values 1, 2 and 3 call the configurator. Any other value changes
         ' nothing, and the list is still reloaded.
         If DataSourceService.DatabaseIndex = 3 Then
-            PCls.AddUserDsn("", "", Me)
+            dsnSetup.AddUserDsn("", "", Me)
         End If
         If DataSourceService.DatabaseIndex = 2 Then
-            PCls.AddDsnFromHandle("", "", Me.Handle.ToInt32)
+            dsnSetup.AddDsnFromHandle("", "", Me.Handle.ToInt32)
         End If
         If DataSourceService.DatabaseIndex = 1 Then
-            PCls.AddSystemDsn("", "", Me)
+            dsnSetup.AddSystemDsn("", "", Me)
         End If
         ReloadRecords()
     End Sub
@@ -55,24 +55,24 @@ Public Class RecordListForm
                 If dgExchange.CurrentRow.Cells(0).Value.ToString = "" Then
                 Else
                     If MessageBox.Show(StringTable.DeleteQuestion, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                        Dim x1 As String = dgExchange.CurrentRow.Cells(0).Value.ToString
-                        PCls = New DsnConfigurator()
+                        Dim sourceName As String = dgExchange.CurrentRow.Cells(0).Value.ToString
+                        dsnSetup = New DsnConfigurator()
                         If DataSourceService.DatabaseIndex = 3 Then
-                            PCls.RemoveUserDsn(x1, "", Me)
+                            dsnSetup.RemoveUserDsn(sourceName, "", Me)
                         End If
                         If DataSourceService.DatabaseIndex = 2 Then
-                            PCls.RemoveSystemDsn(x1, "", Me)
+                            dsnSetup.RemoveSystemDsn(sourceName, "", Me)
                         End If
                         If DataSourceService.DatabaseIndex = 1 Then
-                            PCls.RemoveDsnDetached(x1, "", Me)
+                            dsnSetup.RemoveDsnDetached(sourceName, "", Me)
                         End If
                         ReloadRecords()
                     End If
                 End If
             End If
         Catch ex As Exception
-            Dim _Log As New ErrorLogger
-            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
         End Try
     End Sub
 
@@ -95,17 +95,17 @@ Public Class RecordListForm
             MessageBox.Show(StringTable.NoRowSelectedEdit, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
             BtnAddExchange.Focus()
         ElseIf dgExchange.RowCount > 0 Then
-            Dim x1 As String = dgExchange.CurrentRow.Cells(0).Value.ToString
-            Dim x2 As String = dgExchange.CurrentRow.Cells(1).Value.ToString
-            PCls = New DsnConfigurator()
+            Dim sourceName As String = dgExchange.CurrentRow.Cells(0).Value.ToString
+            Dim sourcePath As String = dgExchange.CurrentRow.Cells(1).Value.ToString
+            dsnSetup = New DsnConfigurator()
             If DataSourceService.DatabaseIndex = 3 Then
-                PCls.ConfigureUserDsn(x1, x2, Me)
+                dsnSetup.ConfigureUserDsn(sourceName, sourcePath, Me)
             End If
             If DataSourceService.DatabaseIndex = 2 Then
-                PCls.ConfigureDsnLegacy(x1, x2, Me)
+                dsnSetup.ConfigureDsnLegacy(sourceName, sourcePath, Me)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
-                PCls.ConfigureSystemDsn(x1, x2, Me)
+                dsnSetup.ConfigureSystemDsn(sourceName, sourcePath, Me)
             End If
             ReloadRecords()
         End If
@@ -131,29 +131,29 @@ Public Class RecordListForm
                     ' Registers this form in CachedItems, where Cancel looks up its previous
                     ' window.
                     AppState.CachedItems.Add(Me)
-                    objMEX.Location = New Point(Location.X, Location.Y)
-                    objMEX.Visible = True
-                    chk = False
+                    detailForm.Location = New Point(Location.X, Location.Y)
+                    detailForm.Visible = True
+                    exitOnClose = False
                     Me.Close()
                 End If
             End If
         Catch ex As Exception
-            Dim _Log As New ErrorLogger
-            _Log.AppendLogLine(Application.StartupPath, ex.Message.ToString)
+            Dim logger As New ErrorLogger
+            logger.AppendLogLine(Application.StartupPath, ex.Message.ToString)
         End Try
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         ' Cancel needs at least one entry in CachedItems. It goes back to the first one, placed
         ' where this form is, and only hides this form.
-        Dim ObjForm As Form = CType(AppState.CachedItems.Item(0), Form)
-        ObjForm.Location = New Point(Location.X, Location.Y)
-        ObjForm.Visible = True
-        chk = False
+        Dim firstForm As Form = CType(AppState.CachedItems.Item(0), Form)
+        firstForm.Location = New Point(Location.X, Location.Y)
+        firstForm.Visible = True
+        exitOnClose = False
         Me.Visible = False
     End Sub
 
-    Private Sub dgvInfrastructure_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgExchange.KeyDown
+    Private Sub dgExchange_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dgExchange.KeyDown
         If dgExchange.RowCount > 0 Then
             If dgExchange.CurrentRow.Cells(1).Value.ToString <> "" Then
                 If e.KeyCode = Keys.Return Then
@@ -167,7 +167,7 @@ Public Class RecordListForm
     ''' Closing that did not come from OK or Cancel exits the application.
     ''' </summary>
     Private Sub Exchange_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-        If chk = True Then
+        If exitOnClose = True Then
             Application.Exit()
         End If
     End Sub

@@ -89,12 +89,12 @@ Partial Public Class SearchCriteriaForm
         Dim ctrl As Control
         For Each ctrl In optionsGroup.Controls
             If ctrl.GetType().Name.ToString().ToLower() = StringTable.ComboTypeName Then
-                Dim t As ComboBox = CType(ctrl, ComboBox)
-                For Each m As String In items
-                    t.Items.Add(m)
+                Dim combo As ComboBox = CType(ctrl, ComboBox)
+                For Each item As String In items
+                    combo.Items.Add(item)
                 Next
-                If t.Items.Count > 0 Then
-                    t.SelectedIndex = 0
+                If combo.Items.Count > 0 Then
+                    combo.SelectedIndex = 0
                 End If
                 If ctrl.Name.ToLower() = StringTable.EmpTypeControlPrefix + dataService.KeyAttribute1.ToLower() OrElse ctrl.Name.ToLower() = StringTable.DepartmentControlPrefix + If(dataService.KeyAttribute2, "").ToLower() OrElse ctrl.Name.ToLower() = StringTable.DnFilterPrefix + dataService.KeyAttribute3.ToLower() Then
                     ctrl.Enabled = False
@@ -109,34 +109,34 @@ Partial Public Class SearchCriteriaForm
         dataService = New DataSourceService
         directoryMapper = New DirectoryMapper
         Try
-            Dim mfilter As String = ""
-            Dim Fvalue As String = ""
-            Dim fcombo As String = ""
+            Dim comboNames As String = ""
+            Dim columnNames As String = ""
+            Dim comboName As String = ""
             Dim filterCount As Integer = 0
             For Each ctrl As Control In optionsGroup.Controls
                 If ctrl.GetType().Name.ToLower() = StringTable.ComboControlType.ToLower() Then
                     ' Index 0 is the default entry and is not counted as a chosen filter.
                     If CType(ctrl, ComboBox).SelectedIndex > 0 Then
                         filterCount += 1
-                        fcombo = CType(ctrl, ComboBox).Name
+                        comboName = CType(ctrl, ComboBox).Name
                         ' Names and values are built in the same control order, so the nth name
                         ' pairs with the nth value, e.g. "a,b," with "x,y,".
-                        mfilter += CType(ctrl, ComboBox).Name + ","
-                        Fvalue &= CStr(CType(ctrl, ComboBox).SelectedItem) & ","
+                        comboNames += CType(ctrl, ComboBox).Name + ","
+                        columnNames &= CStr(CType(ctrl, ComboBox).SelectedItem) & ","
                         AppState.BracketedPicks &= "[" & CStr(CType(ctrl, ComboBox).SelectedItem) & StringTable.FilterValueClose
 
-                        Dim mrtnStr As String = CType(ctrl, ComboBox).SelectedItem.ToString()
-                        directoryMapper.SetCmbSelecteItem(fcombo, mrtnStr)
+                        Dim selectedValue As String = CType(ctrl, ComboBox).SelectedItem.ToString()
+                        directoryMapper.SetCmbSelecteItem(comboName, selectedValue)
                     End If
                 End If
             Next
             AppState.PickCount += filterCount
             ' These keep the trailing comma because they are stored before the trim below.
-            AppState.CriteriaKeys = mfilter
-            AppState.CriteriaColumns = Fvalue
+            AppState.CriteriaKeys = comboNames
+            AppState.CriteriaColumns = columnNames
 
-            mfilter = mfilter.TrimEnd(","c)
-            Fvalue = Fvalue.TrimEnd(","c)
+            comboNames = comboNames.TrimEnd(","c)
+            columnNames = columnNames.TrimEnd(","c)
 
             Dim mainForm As New MainForm2
             ' Pushed so a later window can come back here. btnCancel_Click pops the last entry.

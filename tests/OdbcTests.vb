@@ -201,9 +201,9 @@ Public Class OdbcTests
         For Each enter In {False, True}
             OdbcRegistry.SourceName = Nothing
             Dim list = ShowList(1, dsn(0)).FindForm()
-            If enter Then Ui.Raise(list, "dgvInfrastructure_KeyDown", New KeyEventArgs(Keys.Return)) Else Ui.Raise(list, "btnOK_Click")
+            If enter Then Ui.Raise(list, "dgExchange_KeyDown", New KeyEventArgs(Keys.Return)) Else Ui.Raise(list, "btnOK_Click")
             Ui.Pump()
-            Dim detail = Ui.Field(Of DetailForm)(list, "objMEX")
+            Dim detail = Ui.Field(Of DetailForm)(list, "detailForm")
             Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(dsn))
             Assert.That({detail.Visible, list.Visible}, [Is].EqualTo({True, False}))
             Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("users.ini"))
