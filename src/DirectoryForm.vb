@@ -557,17 +557,17 @@ Public Class DirectoryForm
             If System.Windows.Forms.MessageBox.Show(StringTable.ᥪᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                 Dim sourceName As String = lvwDataSources.SelectedItems(0).Text
                 dsnSetup = New DsnConfigurator()
-                ' Mode 3 removes with RemoveUserDsn, mode 2 with RemoveSystemDsn and mode 1 with
-                ' RemoveDsnDetached. btnSave_Click uses the same pairing before re-adding, so the
+                ' Mode 3 removes with RemoveAccessDsn, mode 2 with RemoveExcelDsn and mode 1 with
+                ' RemoveCsvDsn. btnSave_Click uses the same pairing before re-adding, so the
                 ' two must change together.
                 If DataSourceService.DatabaseIndex = 3 Then
-                    dsnSetup.RemoveUserDsn(sourceName, "", Me)
+                    dsnSetup.RemoveAccessDsn(sourceName, "", Me)
                 End If
                 If DataSourceService.DatabaseIndex = 2 Then
-                    dsnSetup.RemoveSystemDsn(sourceName, "", Me)
+                    dsnSetup.RemoveExcelDsn(sourceName, "", Me)
                 End If
                 If DataSourceService.DatabaseIndex = 1 Then
-                    dsnSetup.RemoveDsnDetached(sourceName, "", Me)
+                    dsnSetup.RemoveCsvDsn(sourceName, "", Me)
                 End If
                 RefreshListView()
             End If
@@ -615,16 +615,16 @@ Public Class DirectoryForm
                     dsnSetup = New DsnConfigurator()
                     If pathIsNew = True OrElse nameIsNew = True Then
                         If DataSourceService.DatabaseIndex = 1 Then
-                            dsnSetup.RemoveDsnDetached(originalSourceName, txtPath.Text, Me)
-                            dsnSetup.AddSystemDsn(txtSourceName.Text, txtPath.Text, Me)
+                            dsnSetup.RemoveCsvDsn(originalSourceName, txtPath.Text, Me)
+                            dsnSetup.AddCsvDsn(txtSourceName.Text, txtPath.Text, Me)
                         End If
                         If DataSourceService.DatabaseIndex = 2 Then
-                            dsnSetup.RemoveSystemDsn(originalSourceName, txtPath.Text, Me)
-                            dsnSetup.AddDsnFromHandle(txtSourceName.Text, txtPath.Text, Me.Handle.ToInt32())
+                            dsnSetup.RemoveExcelDsn(originalSourceName, txtPath.Text, Me)
+                            dsnSetup.AddExcelDsn(txtSourceName.Text, txtPath.Text, Me.Handle.ToInt32())
                         End If
                         If DataSourceService.DatabaseIndex = 3 Then
-                            dsnSetup.RemoveUserDsn(originalSourceName, txtPath.Text, Me)
-                            dsnSetup.AddUserDsn(txtSourceName.Text, txtPath.Text, Me)
+                            dsnSetup.RemoveAccessDsn(originalSourceName, txtPath.Text, Me)
+                            dsnSetup.AddAccessDsn(txtSourceName.Text, txtPath.Text, Me)
                         End If
                         btnSave.Text = StringTable.ᥬᙅ
                         btnModify.Enabled = True
@@ -642,13 +642,13 @@ Public Class DirectoryForm
                 ElseIf nameIsNew = True AndAlso pathIsNew <> False Then
                     dsnSetup = New DsnConfigurator()
                     If DataSourceService.DatabaseIndex = 1 Then
-                        dsnSetup.AddSystemDsn(txtSourceName.Text, txtPath.Text, Me)
+                        dsnSetup.AddCsvDsn(txtSourceName.Text, txtPath.Text, Me)
                     End If
                     If DataSourceService.DatabaseIndex = 2 Then
-                        dsnSetup.AddDsnFromHandle(txtSourceName.Text, txtPath.Text, Me.Handle.ToInt32())
+                        dsnSetup.AddExcelDsn(txtSourceName.Text, txtPath.Text, Me.Handle.ToInt32())
                     End If
                     If DataSourceService.DatabaseIndex = 3 Then
-                        dsnSetup.AddUserDsn(txtSourceName.Text, txtPath.Text, Me)
+                        dsnSetup.AddAccessDsn(txtSourceName.Text, txtPath.Text, Me)
                     End If
                     btnSave.Text = StringTable.ᥲᙅ
                     btnModify.Enabled = True

@@ -13,7 +13,7 @@ Class DsnConfigurator
     Private Shared Function SQLConfigDataSource(ByVal hWnd As IntPtr, ByVal request As _
         Integer, ByVal driver As String, ByVal attributes As String) As Boolean
     End Function
-    Public Function AddUserDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function AddAccessDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim hwnd As IntPtr, Result As Boolean
         ' A zero window handle lets the driver set up the data source without showing its dialog.
         hwnd = IntPtr.Zero
@@ -22,7 +22,7 @@ Class DsnConfigurator
         Result = SQLConfigDataSource(hwnd, 1, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function ConfigureUserDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function ConfigureAccessDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim _ptr As IntPtr = frm.Handle
         ' frm must not be Nothing, and its handle must fit in 32 bits, otherwise ToInt32 throws
         ' OverflowException.
@@ -33,7 +33,7 @@ Class DsnConfigurator
         Result = SQLConfigDataSource(hwnd, 2, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function RemoveUserDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function RemoveAccessDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim _ptr As IntPtr = frm.Handle
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
@@ -42,7 +42,7 @@ Class DsnConfigurator
             & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function AddSystemDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function AddCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
 
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
@@ -50,7 +50,7 @@ Class DsnConfigurator
         Result = SQLConfigDataSource(hwnd, 1, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0) & "SourceType=DBC" & Chr(0))
         Return Result
     End Function
-    Public Function ConfigureSystemDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function ConfigureCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim _ptr As IntPtr = frm.Handle
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
@@ -58,14 +58,14 @@ Class DsnConfigurator
         Result = SQLConfigDataSource(hwnd, 2, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function AddDsnFromHandle(ByVal DSName As String, ByVal DBPath As String, ByVal handle As Integer) As Boolean
+    Public Function AddExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal handle As Integer) As Boolean
         Dim Result As Boolean
-        Dim HL As IntPtr, aVal As Integer = 1
-        HL = IntPtr.Zero
-        Result = SQLConfigDataSource(HL, 1, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Dim hwnd As IntPtr
+        hwnd = IntPtr.Zero
+        Result = SQLConfigDataSource(hwnd, 1, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function RemoveSystemDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function RemoveExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim _ptr As IntPtr = frm.Handle
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
@@ -73,13 +73,13 @@ Class DsnConfigurator
         Result = SQLConfigDataSource(hwnd, 3, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function RemoveDsnDetached(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function RemoveCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
         Result = SQLConfigDataSource(hwnd, 3, "Oracle ODBC Driver", "DSN=" & DSName & Chr(0) & "Database=" & DBPath & Chr(0))
         Return Result
     End Function
-    Public Function ConfigureDsnLegacy(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
+    Public Function ConfigureExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim _ptr As IntPtr = frm.Handle
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)

@@ -34,13 +34,13 @@ Public Class RecordListForm
         ' Only DatabaseIndex values 1, 2 and 3 call the configurator. Any other value changes
         ' nothing, and the list is still reloaded.
         If DataSourceService.DatabaseIndex = 3 Then
-            dsnSetup.AddUserDsn("", "", Me)
+            dsnSetup.AddAccessDsn("", "", Me)
         End If
         If DataSourceService.DatabaseIndex = 2 Then
-            dsnSetup.AddDsnFromHandle("", "", Me.Handle.ToInt32)
+            dsnSetup.AddExcelDsn("", "", Me.Handle.ToInt32)
         End If
         If DataSourceService.DatabaseIndex = 1 Then
-            dsnSetup.AddSystemDsn("", "", Me)
+            dsnSetup.AddCsvDsn("", "", Me)
         End If
         ReloadRecords()
     End Sub
@@ -58,13 +58,13 @@ Public Class RecordListForm
                         Dim sourceName As String = dgExchange.CurrentRow.Cells(0).Value.ToString
                         dsnSetup = New DsnConfigurator()
                         If DataSourceService.DatabaseIndex = 3 Then
-                            dsnSetup.RemoveUserDsn(sourceName, "", Me)
+                            dsnSetup.RemoveAccessDsn(sourceName, "", Me)
                         End If
                         If DataSourceService.DatabaseIndex = 2 Then
-                            dsnSetup.RemoveSystemDsn(sourceName, "", Me)
+                            dsnSetup.RemoveExcelDsn(sourceName, "", Me)
                         End If
                         If DataSourceService.DatabaseIndex = 1 Then
-                            dsnSetup.RemoveDsnDetached(sourceName, "", Me)
+                            dsnSetup.RemoveCsvDsn(sourceName, "", Me)
                         End If
                         ReloadRecords()
                     End If
@@ -99,13 +99,13 @@ Public Class RecordListForm
             Dim sourcePath As String = dgExchange.CurrentRow.Cells(1).Value.ToString
             dsnSetup = New DsnConfigurator()
             If DataSourceService.DatabaseIndex = 3 Then
-                dsnSetup.ConfigureUserDsn(sourceName, sourcePath, Me)
+                dsnSetup.ConfigureAccessDsn(sourceName, sourcePath, Me)
             End If
             If DataSourceService.DatabaseIndex = 2 Then
-                dsnSetup.ConfigureDsnLegacy(sourceName, sourcePath, Me)
+                dsnSetup.ConfigureExcelDsn(sourceName, sourcePath, Me)
             End If
             If DataSourceService.DatabaseIndex = 1 Then
-                dsnSetup.ConfigureSystemDsn(sourceName, sourcePath, Me)
+                dsnSetup.ConfigureCsvDsn(sourceName, sourcePath, Me)
             End If
             ReloadRecords()
         End If

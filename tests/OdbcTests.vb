@@ -7,8 +7,8 @@ Imports System.Reflection
 Public Class OdbcTests
     Private Const Hidden = BindingFlags.NonPublic Or BindingFlags.Instance, Password = "Pa55word.2026"
     Private Shared ReadOnly Samples() As String = {"", "folder/users.ini", "users.xls", "users.mdb"}
-    Private Shared ReadOnly Adders() As String = {"", "AddSystemDsn", "AddDsnFromHandle", "AddUserDsn"}
-    Private Shared ReadOnly Removers() As String = {"", "RemoveDsnDetached", "RemoveSystemDsn", "RemoveUserDsn"}
+    Private Shared ReadOnly Adders() As String = {"", "AddCsvDsn", "AddExcelDsn", "AddAccessDsn"}
+    Private Shared ReadOnly Removers() As String = {"", "RemoveCsvDsn", "RemoveExcelDsn", "RemoveAccessDsn"}
     Private ReadOnly added As New List(Of Tuple(Of Integer, String)), folders As New List(Of String)
 
     <TearDown>
