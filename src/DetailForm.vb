@@ -61,12 +61,12 @@ Public Class DetailForm
 
     Private Sub BtnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnNext.Click
         If CboTable.SelectedIndex <= 0 Then
-            MessageBox.Show("Choose the table to read.", OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Choose the table to read.", OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             CboTable.Focus()
             Return
         End If
         If CboAttribute1.SelectedIndex < 0 OrElse CboColumn1.SelectedIndex <= 0 Then
-            MessageBox.Show("Choose the first key's attribute and column.", OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Choose the first key's attribute and column.", OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             CboColumn1.Focus()
             Return
         End If

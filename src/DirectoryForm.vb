@@ -163,7 +163,7 @@ Public Class DirectoryForm
     Private Sub LoadDatabases()
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         If cboServer.Text = StringTable.ᤒᙅ Then
-            System.Windows.Forms.MessageBox.Show(StringTable.ᤔᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+            System.Windows.Forms.MessageBox.Show(StringTable.ᤔᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
             cboServer.Focus()
             If cboServer.Focus() = True Then
             End If
@@ -174,7 +174,7 @@ Public Class DirectoryForm
         Try
             If rdoSqlAuth.Checked = True Then
                 If txtUserName.Text.Trim() = "" Then
-                    System.Windows.Forms.MessageBox.Show(StringTable.ᤖᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                    System.Windows.Forms.MessageBox.Show(StringTable.ᤖᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     txtUserName.Focus()
                     If txtUserName.Focus() = True Then
                         Return
@@ -225,7 +225,7 @@ Public Class DirectoryForm
                     cboDatabase.Items.Add(database)
                 Next
             Else
-                System.Windows.Forms.MessageBox.Show(StringTable.ᤚᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(StringTable.ᤚᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             End If
             ' Written only after a successful browse, so a failed attempt keeps the previous
             ' values.
@@ -239,22 +239,22 @@ Public Class DirectoryForm
             ' The exception Source separates a server failure from a login failure. The flags set
             ' here are read by btnConnect_Click after this method returns.
             If ex.Source.ToString() = StringTable.ᤙᙅ Then
-                System.Windows.Forms.MessageBox.Show(StringTable.ᤞᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(StringTable.ᤞᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 DomainError = True
                 cboServer.Focus()
                 Return
             End If
             If ex.Source.ToString() = StringTable.acz Then
-                System.Windows.Forms.MessageBox.Show(StringTable.adb, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(StringTable.adb, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 AccountError = True
                 txtUserName.Focus()
                 Return
             End If
             If ex.Message.ToString() = StringTable.ade Then
-                System.Windows.Forms.MessageBox.Show(StringTable.adg, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(StringTable.adg, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 Return
             End If
-            System.Windows.Forms.MessageBox.Show(StringTable.adi, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            System.Windows.Forms.MessageBox.Show(StringTable.adi, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             Return
         End Try
         ' Preselects the first entry, which is the one added ahead of the database names.
@@ -269,7 +269,7 @@ Public Class DirectoryForm
 #Region "Save src & add new Account"
         Dim newDetailForm As New DetailForm()
         If cboMode.SelectedIndex = -1 AndAlso cboMode.Text <> "" Then
-            System.Windows.Forms.MessageBox.Show(StringTable.adm, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+            System.Windows.Forms.MessageBox.Show(StringTable.adm, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
         End If
         dataService = New DataSourceService()
         Dim selectedMode As Integer = cboMode.FindString(cboMode.Text)
@@ -278,7 +278,7 @@ Public Class DirectoryForm
         cboMode.SelectedIndex = selectedMode
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         If cboMode.Text = "" Then
-            System.Windows.Forms.MessageBox.Show(StringTable.ado, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+            System.Windows.Forms.MessageBox.Show(StringTable.ado, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
             cboMode.Focus()
             Return
         End If
@@ -287,19 +287,19 @@ Public Class DirectoryForm
         Try
             If selectedMode = 0 Then
                 If cboServer.Text = StringTable.adq Then
-                    System.Windows.Forms.MessageBox.Show(StringTable.ads, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                    System.Windows.Forms.MessageBox.Show(StringTable.ads, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     cboServer.Focus()
                     Return
                 End If
                 If rdoSqlAuth.Checked = True AndAlso txtUserName.Text.Trim() = "" Then
-                    System.Windows.Forms.MessageBox.Show(StringTable.adu, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                    System.Windows.Forms.MessageBox.Show(StringTable.adu, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     txtUserName.Focus()
                     Return
                 End If
                 ' An empty LastAccount means nothing was browsed yet, and the check passes. The
                 ' account compare is case-sensitive, while the server compare below ignores case.
                 If (LastAccount <> txtUserName.Text.Trim()) AndAlso rdoSqlAuth.Checked = True AndAlso LastAccount <> "" Then
-                    System.Windows.Forms.MessageBox.Show(StringTable.adw, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                    System.Windows.Forms.MessageBox.Show(StringTable.adw, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                     txtUserName.Focus()
                     cboDatabase.Items.Clear()
                     Return
@@ -307,7 +307,7 @@ Public Class DirectoryForm
 
                 If LastDomain.ToLower() <> cboServer.Text.Trim().ToLower() AndAlso LastDomain <> "" Then
 
-                    System.Windows.Forms.MessageBox.Show(StringTable.ady, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                    System.Windows.Forms.MessageBox.Show(StringTable.ady, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                     cboServer.Focus()
                     cboDatabase.Items.Clear()
                     Return
@@ -326,7 +326,7 @@ Public Class DirectoryForm
 
                 ' Check the user Containers for error checking
                 If (cboDatabase.Text = StringTable.aea) OrElse (cboDatabase.Text = "") Then
-                    System.Windows.Forms.MessageBox.Show(StringTable.aec, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                    System.Windows.Forms.MessageBox.Show(StringTable.aec, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     cboDatabase.Focus()
                     Return
                 End If
@@ -385,7 +385,7 @@ Public Class DirectoryForm
                     Dim firstForm As System.Windows.Forms.Form = CType(AppState.CachedItems(0), System.Windows.Forms.Form)
                     firstForm.Visible = False
                 Else
-                    System.Windows.Forms.MessageBox.Show(StringTable.ᥚᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                    System.Windows.Forms.MessageBox.Show(StringTable.ᥚᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                     Return
                 End If
             Catch ex As System.Exception
@@ -546,7 +546,7 @@ Public Class DirectoryForm
     Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             If lvwDataSources.SelectedItems.Count = 0 Then
-                System.Windows.Forms.MessageBox.Show(StringTable.ᥨᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+                System.Windows.Forms.MessageBox.Show(StringTable.ᥨᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                 btnSave.Focus()
                 Return
             End If
@@ -554,7 +554,7 @@ Public Class DirectoryForm
             If lvwDataSources.SelectedItems(0).Text = "" Then
                 Return
             End If
-            If System.Windows.Forms.MessageBox.Show(StringTable.ᥪᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
+            If System.Windows.Forms.MessageBox.Show(StringTable.ᥪᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                 Dim sourceName As String = lvwDataSources.SelectedItems(0).Text
                 dsnSetup = New DsnConfigurator()
                 ' Mode 3 removes with RemoveAccessDsn, mode 2 with RemoveExcelDsn and mode 1 with
@@ -635,7 +635,7 @@ Public Class DirectoryForm
                         isModifying = False
                     Else
                         If pathIsNew <> True Then
-                            System.Windows.Forms.MessageBox.Show(StringTable.ᥰᙅ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                            System.Windows.Forms.MessageBox.Show(StringTable.ᥰᙅ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                         End If
                         btnCancelEdit.Enabled = True
                     End If
@@ -660,21 +660,21 @@ Public Class DirectoryForm
                     ' A duplicate path is reported ahead of a duplicate name. In edit mode neither
                     ' is reported here.
                     If pathIsNew = False AndAlso isModifying = False Then
-                        System.Windows.Forms.MessageBox.Show(StringTable.ᙄᙆ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                        System.Windows.Forms.MessageBox.Show(StringTable.ᙄᙆ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                     ElseIf nameIsNew = False AndAlso isModifying = False Then
-                        System.Windows.Forms.MessageBox.Show(StringTable.ᙆᙆ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                        System.Windows.Forms.MessageBox.Show(StringTable.ᙆᙆ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                     End If
                     If nameIsNew = True Then
                         isModifying = False
                     End If
                 End If
             Else
-                System.Windows.Forms.MessageBox.Show(StringTable.ᙈᙆ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                System.Windows.Forms.MessageBox.Show(StringTable.ᙈᙆ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
                 btnCancelEdit.Enabled = True
             End If
             RefreshListView()
         Else
-            System.Windows.Forms.MessageBox.Show(StringTable.ᙊᙆ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            System.Windows.Forms.MessageBox.Show(StringTable.ᙊᙆ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End If
         ' Selection is restored by position, not by name. After the sorted list is refilled, the
         ' same index may hold a different row.
@@ -726,7 +726,7 @@ Public Class DirectoryForm
 
     Private Sub btnModify_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If lvwDataSources.SelectedItems.Count = 0 Then
-            System.Windows.Forms.MessageBox.Show(StringTable.ᙖᙆ, OdbcDsnInfo.DefaultSetting, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+            System.Windows.Forms.MessageBox.Show(StringTable.ᙖᙆ, OdbcDsnInfo.MessageCaption, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
             btnSave.Focus()
             Return
         End If

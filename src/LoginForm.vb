@@ -23,13 +23,13 @@ Partial Public Class LoginForm
     Private Function CheckFields() As Boolean
 
         If txtUser.Text.Trim = "" Then
-            MessageBox.Show(StringTable.pq, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.pq, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             txtUser.Focus()
             Return False
         End If
         If txtDomain.Text.Trim = "" Then
             If IsPlainUserName() Then
-                MessageBox.Show(StringTable.pr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.pr, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 txtDomain.Focus()
                 Return False
             End If
@@ -90,7 +90,7 @@ Partial Public Class LoginForm
         Try
             valid = dataService.ValidateDomainLogin(dataService.DirectoryServer, dataService.DirectoryUser.Trim(), dataService.DirectoryPassword)
             If valid = False Then
-                MessageBox.Show(StringTable.pt, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(StringTable.pt, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
             AppState.CachedItems.Add(Me)
@@ -106,9 +106,9 @@ Partial Public Class LoginForm
             Me.Close()
         Catch ex As Exception
             If ex.Message.ToString = StringTable.pv Then
-                MessageBox.Show(StringTable.px, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(StringTable.px, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
-                MessageBox.Show(ex.Message, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ex.Message, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
             Exit Sub
         End Try

@@ -291,7 +291,7 @@ Public Class MainForm2
             Next
 
             If AppState.PickCount = 0 Then
-                MessageBox.Show(StringTable.LowLevel, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.LowLevel, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
             ' The picks of all three mapping forms, in form order.
@@ -302,7 +302,7 @@ Public Class MainForm2
             AppState.AllColumns = AppState.MainFormColumns + AppState.CriteriaColumns + AppState.FilterColumns
 
             If AppState.AllColumns = "" Then
-                MessageBox.Show(StringTable.LowCr, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.LowCr, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return
             End If
             dataService.MappingKeys = (AppState.AllKeys.TrimEnd(","c))
@@ -360,13 +360,13 @@ Public Class MainForm2
     ''' </summary>
     Private Sub ComboLevel5_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboLevel5.SelectedIndexChanged
         If ComboLevel4.SelectedIndex > 0 Then
-            MessageBox.Show(StringTable.OBL1, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.OBL1, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ComboLevel4.SelectedIndex = 0
         End If
     End Sub
     Private Sub ComboLevel3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboLevel3.SelectedIndexChanged
         If ComboLevel4.SelectedIndex > 0 Then
-            MessageBox.Show(StringTable.OBL2, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.OBL2, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             ComboLevel4.SelectedIndex = 0
             ' Resetting ComboLevel3 re-enters this handler, but ComboLevel4 is already 0 by then,
             ' so it does not loop.

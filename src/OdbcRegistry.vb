@@ -82,7 +82,7 @@ Public Class OdbcDsnInfo
     Public Description As String = Nothing
     Public Server As String = Nothing
     Public Driver As String = Nothing
-    Public Shared DefaultSetting As String = StringTable.xo
+    Public Shared MessageCaption As String = StringTable.xo
 End Class
 
 Public Class OdbcRegistry

@@ -48,13 +48,13 @@ Public Class RecordListForm
     Private Sub BtnDeleteExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnDeleteExchange.Click
         Try
             If dgExchange.RowCount = 0 Then
-                MessageBox.Show(StringTable.NoRowSelectedDelete, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.NoRowSelectedDelete, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 BtnAddExchange.Focus()
             ElseIf dgExchange.RowCount > 0 Then
                 ' A row whose first cell is blank is skipped without a message.
                 If dgExchange.CurrentRow.Cells(0).Value.ToString = "" Then
                 Else
-                    If MessageBox.Show(StringTable.DeleteQuestion, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                    If MessageBox.Show(StringTable.DeleteQuestion, OdbcDsnInfo.MessageCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                         Dim sourceName As String = dgExchange.CurrentRow.Cells(0).Value.ToString
                         dsnSetup = New DsnConfigurator()
                         If DataSourceService.DatabaseIndex = 3 Then
@@ -92,7 +92,7 @@ Public Class RecordListForm
 
     Private Sub BtnUpDateExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpDateExchange.Click
         If dgExchange.RowCount = 0 Then
-            MessageBox.Show(StringTable.NoRowSelectedEdit, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(StringTable.NoRowSelectedEdit, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
             BtnAddExchange.Focus()
         ElseIf dgExchange.RowCount > 0 Then
             Dim sourceName As String = dgExchange.CurrentRow.Cells(0).Value.ToString
@@ -114,13 +114,13 @@ Public Class RecordListForm
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             If dgExchange.RowCount = 0 Then
-                MessageBox.Show(StringTable.NoRowSelected, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(StringTable.NoRowSelected, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 BtnAddExchange.Focus()
             ElseIf dgExchange.RowCount > 0 Then
                 ' The second cell must be filled before the entry can be handed on. Otherwise the
                 ' user is sent to Edit.
                 If dgExchange.CurrentRow.Cells(1).Value.ToString = "" Then
-                    MessageBox.Show(StringTable.NoInfrSelected, OdbcDsnInfo.DefaultSetting, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(StringTable.NoInfrSelected, OdbcDsnInfo.MessageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     BtnUpDateExchange.Focus()
                 Else
                     ' SourceName and SourcePath are set before the detail window is shown, so
