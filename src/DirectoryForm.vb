@@ -763,9 +763,9 @@ Public Class DirectoryForm
     End Sub
 
     Private Sub txtSourceName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' 13 is Enter and 27 is Escape. PerformClick raises nothing while the target button is
+        ' Cr is Enter and 27 is Escape. PerformClick raises nothing while the target button is
         ' disabled.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnSave.PerformClick()
         End If
         If e.KeyChar = ChrW(27) Then
@@ -774,7 +774,7 @@ Public Class DirectoryForm
     End Sub
 
     Private Sub txtPath_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnSave.PerformClick()
         End If
         If e.KeyChar = ChrW(27) Then
@@ -790,14 +790,14 @@ Public Class DirectoryForm
 
     Private Sub lvwDataSources_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         ' Enter in the list acts like Next and opens the selected source.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnNext.PerformClick()
         End If
     End Sub
 
     Private Sub cboDatabase_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         ' Enter in the database list acts like Next and builds the connection.
-        If e.KeyChar = ChrW(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             btnNext.PerformClick()
         End If
     End Sub

@@ -19,7 +19,7 @@ Class DsnConfigurator
         hwnd = IntPtr.Zero
         ' For "Sales" and "C:\db\s.mdb" the attributes are "DSN=Sales", a null, "DBQ=C:\db\s.mdb"
         ' and a final null.
-        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function ConfigureAccessDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -30,7 +30,7 @@ Class DsnConfigurator
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
         ' Passing the form's handle lets the driver show its setup dialog owned by that form.
-        Result = SQLConfigDataSource(hwnd, 2, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 2, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function RemoveAccessDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -38,8 +38,8 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 3, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & Chr(0) & "DBQ=" _
-            & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 3, "Microsoft Access Driver (*.mdb)", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" _
+            & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function AddCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -47,7 +47,7 @@ Class DsnConfigurator
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
         ' SourceType=DBC tells the FoxPro driver that DBQ names a database container file.
-        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0) & "SourceType=DBC" & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 1, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar & "SourceType=DBC" & ControlChars.NullChar)
         Return Result
     End Function
     Public Function ConfigureCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -55,14 +55,14 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 2, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 2, "Microsoft Visual FoxPro Driver", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function AddExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal handle As Integer) As Boolean
         Dim Result As Boolean
         Dim hwnd As IntPtr
         hwnd = IntPtr.Zero
-        Result = SQLConfigDataSource(hwnd, 1, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 1, "Exa Development Driver (*.xhs)", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function RemoveExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -70,13 +70,13 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 3, "Exa Development Driver (*.xhs)", "DSN=" & DSName & Chr(0) & "DBQ=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 3, "Exa Development Driver (*.xhs)", "DSN=" & DSName & ControlChars.NullChar & "DBQ=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function RemoveCsvDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
         Dim hwnd As IntPtr, Result As Boolean
         hwnd = IntPtr.Zero
-        Result = SQLConfigDataSource(hwnd, 3, "Oracle ODBC Driver", "DSN=" & DSName & Chr(0) & "Database=" & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 3, "Oracle ODBC Driver", "DSN=" & DSName & ControlChars.NullChar & "Database=" & DBPath & ControlChars.NullChar)
         Return Result
     End Function
     Public Function ConfigureExcelDsn(ByVal DSName As String, ByVal DBPath As String, ByVal frm As Form) As Boolean
@@ -84,7 +84,7 @@ Class DsnConfigurator
         Dim handle As Integer = _ptr.ToInt32()
         Dim hwnd As IntPtr = CType(handle, IntPtr)
         Dim Result As Boolean
-        Result = SQLConfigDataSource(hwnd, 2, "Informix 3.20 32-Bit", "DSN=" & DSName & Chr(0) & "Database = " & DBPath & Chr(0))
+        Result = SQLConfigDataSource(hwnd, 2, "Informix 3.20 32-Bit", "DSN=" & DSName & ControlChars.NullChar & "Database = " & DBPath & ControlChars.NullChar)
         Return Result
     End Function
 
