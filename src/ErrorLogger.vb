@@ -8,11 +8,11 @@ Public Class ErrorLogger
     ''' This value is fixed when the logger is created, so every line written through one instance
     ''' carries that moment. It uses the current culture's format.
     ''' </summary>
-    Dim TodayDate As String = (DateTime.Now.ToShortDateString.ToString & " " & DateTime.Now.ToLongTimeString.ToString & ":"c)
+    Dim TodayDate As String = (DateTime.Now.ToShortDateString & " " & DateTime.Now.ToLongTimeString & ":"c)
     Dim ErrorLogFileName As String
 
     Sub New()
-        Dim strFilenamedate As String = CStr(DateTime.Now.Year.ToString()) + DateTime.Now.Month.ToString() + DateTime.Now.Day.ToString()
+        Dim strFilenamedate As String = DateTime.Now.Year.ToString() + DateTime.Now.Month.ToString() + DateTime.Now.Day.ToString()
         ErrorLogFileName = strFilenamedate
     End Sub
 

@@ -99,7 +99,7 @@ Public Class MainForm
                 fetcher = New RecordFetcher
                 values = fetcher.FetchValues(query, DataSourceService.DatabaseIndex)
                 For Each ctl In CriteriaGroup.Controls
-                    If ctl.GetType.Name.ToString.ToLower = StringTable.ComboBoxTypeName Then
+                    If ctl.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
                         fetcher = New RecordFetcher
                         combo = CType(ctl, ComboBox)
                         For Each item In values
@@ -170,7 +170,7 @@ Public Class MainForm
         Dim ctl As System.Windows.Forms.Control
         Dim combo As System.Windows.Forms.ComboBox
         For Each ctl In CriteriaGroup.Controls
-            If ctl.GetType.Name.ToString.ToLower = StringTable.ComboBoxTypeName Then
+            If ctl.GetType.Name.ToLower = StringTable.ComboBoxTypeName Then
                 combo = CType(ctl, ComboBox)
                 For Each item As String In items
                     combo.Items.Add(item)

@@ -194,7 +194,7 @@ Public Class MainForm2
                 For Each c As Control In FilterGroup.Controls
                     ' Only the type name is lowercased, so the table value must already be
                     ' lowercase to match.
-                    If (c.GetType().Name.ToString().ToLower() = StringTable.combo) Then
+                    If (c.GetType().Name.ToLower() = StringTable.combo) Then
                         fetcher = New RecordFetcher()
 
                         Dim cbo As ComboBox = CType(c, ComboBox)
@@ -340,7 +340,7 @@ Public Class MainForm2
     End Sub
     Private Sub fillComboboxItems(ByVal bindList1 As ArrayList)
         For Each c As Control In FilterGroup.Controls
-            If c.GetType().Name.ToString().ToLower() = StringTable.OBC Then
+            If c.GetType().Name.ToLower() = StringTable.OBC Then
                 Dim cbo1 As ComboBox = CType(c, ComboBox)
                 For Each names As String In bindList1
                     cbo1.Items.Add(names)

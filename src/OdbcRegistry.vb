@@ -197,7 +197,7 @@ Public Class OdbcRegistry
             ' Sized to match valueNames so CreateFromElements can pair the two arrays by index.
             ReDim values(valueNames.Length - 1)
 
-            Dim sourceName As String = dsnName.ToString
+            Dim sourceName As String = dsnName
             Dim sourceValue As String = ""
 
             ' The scan stops at the first of the two marked names, so any later entries in values

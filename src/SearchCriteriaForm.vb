@@ -32,7 +32,7 @@ Partial Public Class SearchCriteriaForm
                 For Each ctrl In optionsGroup.Controls
                     ' Only combo boxes are filled. Labels in the same group are skipped by
                     ' comparing the lower-cased type name.
-                    If ctrl.GetType().Name.ToString().ToLower() = StringTable.ComboBoxTypeName Then
+                    If ctrl.GetType().Name.ToLower() = StringTable.ComboBoxTypeName Then
                         recordFetcher = New RecordFetcher
                         Dim combo As ComboBox = CType(ctrl, ComboBox)
                         For Each value As String In values
@@ -88,7 +88,7 @@ Partial Public Class SearchCriteriaForm
     Private Sub FillFilterCombos(ByVal items As ArrayList)
         Dim ctrl As Control
         For Each ctrl In optionsGroup.Controls
-            If ctrl.GetType().Name.ToString().ToLower() = StringTable.ComboTypeName Then
+            If ctrl.GetType().Name.ToLower() = StringTable.ComboTypeName Then
                 Dim combo As ComboBox = CType(ctrl, ComboBox)
                 For Each item As String In items
                     combo.Items.Add(item)
