@@ -1,8 +1,9 @@
 Public Class RecordListForm
     Private dsnSetup As DsnConfigurator
     ''' <summary>
-    ''' Stays True unless OK or Cancel hands off to another window, so any other close, such as the
-    ''' title-bar X, ends the whole application in Exchange_Closed.
+    ''' Stays True unless Cancel hands off to another window, so any other close, such as the
+    ''' title-bar X, ends the whole application in Exchange_Closed. OK only hides this form, which
+    ''' DetailForm's Back shows again.
     ''' </summary>
     Private exitOnClose As Boolean = True
     Dim detailForm As New DetailForm
@@ -133,8 +134,7 @@ Public Class RecordListForm
                     AppState.CachedItems.Add(Me)
                     detailForm.Location = New Point(Location.X, Location.Y)
                     detailForm.Visible = True
-                    exitOnClose = False
-                    Me.Close()
+                    Me.Visible = False
                 End If
             End If
         Catch ex As Exception
@@ -164,7 +164,7 @@ Public Class RecordListForm
     End Sub
 
     ''' <summary>
-    ''' Closing that did not come from OK or Cancel exits the application.
+    ''' Closing that did not follow Cancel exits the application.
     ''' </summary>
     Private Sub Exchange_Closed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         If exitOnClose = True Then

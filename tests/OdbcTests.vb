@@ -207,6 +207,9 @@ Public Class OdbcTests
             Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(dsn))
             Assert.That({detail.Visible, list.Visible}, [Is].EqualTo({True, False}))
             Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("users.ini"))
+            ' Back from that DetailForm shows the list again.
+            Ui.Raise(detail, "BtnBack_Click")
+            Assert.That({list.Visible, list.IsDisposed, detail.Visible}, [Is].EqualTo({True, False, False}))
         Next
     End Sub
 
