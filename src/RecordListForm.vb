@@ -134,6 +134,7 @@ Public Class RecordListForm
                     AppState.CachedItems.Add(Me)
                     detailForm.Location = New Point(Location.X, Location.Y)
                     detailForm.Visible = True
+                    detailForm.LoadTables()
                     Me.Visible = False
                 End If
             End If

@@ -197,12 +197,16 @@ Public Class OdbcTests
 
     <Test>
     Public Sub RecordListOkOrEnterHandsTheRowToADetailForm()
-        Dim dsn = AddDsn(1)
+        Dim dsn = AddDsn(1), other = AddDsn(1)
+        File.Move(Path.Combine(other(1), "users.ini"), Path.Combine(other(1), "staff.ini"))
         For Each enter In {False, True}
             OdbcRegistry.SourceName = Nothing
-            Dim list = ShowList(1, dsn(0)).FindForm()
-            If enter Then Ui.Raise(list, "dgExchange_KeyDown", New KeyEventArgs(Keys.Return)) Else Ui.Raise(list, "btnOK_Click")
-            Ui.Pump()
+            Dim grid = ShowList(1, dsn(0)), list = grid.FindForm()
+            Dim handOn = Sub()
+                             If enter Then Ui.Raise(list, "dgExchange_KeyDown", New KeyEventArgs(Keys.Return)) Else Ui.Raise(list, "btnOK_Click")
+                             Ui.Pump()
+                         End Sub
+            handOn()
             Dim detail = Ui.Field(Of DetailForm)(list, "detailForm")
             Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(dsn))
             Assert.That({detail.Visible, list.Visible}, [Is].EqualTo({True, False}))
@@ -210,6 +214,11 @@ Public Class OdbcTests
             ' Back from that DetailForm shows the list again.
             Ui.Raise(detail, "BtnBack_Click")
             Assert.That({list.Visible, list.IsDisposed, detail.Visible}, [Is].EqualTo({True, False, False}))
+            ' OK on another source lists that source's tables, not the first one's.
+            grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = other(0)).Cells(0)
+            handOn()
+            Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(other))
+            Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("staff.ini").And.None.EndsWith("users.ini"))
         Next
     End Sub
 
