@@ -133,8 +133,8 @@ Public Class RecordListForm
                     ' window.
                     AppState.CachedItems.Add(Me)
                     detailForm.Location = New Point(Location.X, Location.Y)
-                    detailForm.Visible = True
                     detailForm.LoadTables()
+                    detailForm.Visible = True
                     Me.Visible = False
                 End If
             End If
