@@ -163,11 +163,15 @@ Public Class OdbcTests
         list.Show()
         Ui.Pump()
         Dim grid = Ui.Field(Of DataGridView)(list, "dgExchange")
-        For Each row As DataGridViewRow In grid.Rows
-            If CStr(row.Cells(0).Value) = current Then grid.CurrentCell = row.Cells(0)
-        Next
+        ChooseRow(grid, current)
         Return grid
     End Function
+
+    Private Shared Sub ChooseRow(grid As DataGridView, name As String)
+        For Each row As DataGridViewRow In grid.Rows
+            If CStr(row.Cells(0).Value) = name Then grid.CurrentCell = row.Cells(0)
+        Next
+    End Sub
 
     <Test>
     Public Sub RecordListListsTheModesSourcesEditsDeletesAndAddsNothingUnnamed()
@@ -215,7 +219,7 @@ Public Class OdbcTests
             Ui.Raise(detail, "BtnBack_Click")
             Assert.That({list.Visible, list.IsDisposed, detail.Visible}, [Is].EqualTo({True, False, False}))
             ' OK on another source lists that source's tables, not the first one's.
-            grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = other(0)).Cells(0)
+            ChooseRow(grid, other(0))
             handOn()
             Assert.That({OdbcRegistry.SourceName, OdbcRegistry.SourcePath}, [Is].EqualTo(other))
             Assert.That(detail.CboTable.Items.Cast(Of String)(), Has.Some.EndsWith("staff.ini").And.None.EndsWith("users.ini"))
