@@ -12,5 +12,6 @@ echo "export FONTCONFIG_FILE=$stubs/fonts.conf" > "$root/.run/env.fonts.sh"
 if [ "$1" = program ]; then
     for env in "$root"/.run/env.*.sh; do [ -f "$env" ] && . "$env"; done
     dotnet build "$root/src/ActiveDirectory20Properties.vbproj" -nologo -v q
-    cd "$root/src/bin/Debug/net48" && exec mono ActiveDirectory20.exe
+    # One CPU, as tests/run.sh says: Mono's LDAP client races on two.
+    cd "$root/src/bin/Debug/net48" && exec taskset -c 0 mono ActiveDirectory20.exe
 fi
